@@ -13,7 +13,7 @@ internal class intermediate : IDisposable {
 		string[] st = new string[1];
 		st[0] = "-1";
 		itemStack = st;
-		dataStack = st;
+		dataStack = (string[])st.Clone();
 		stackCount = 0;
 		getCount = 0;
 	}

@@ -1,5 +1,4 @@
 using System;
-using caldatec;
 
 /// <summary>
 /// Builds encoded values from the intermediate list written by tagOriginal.tagAsn1, consuming

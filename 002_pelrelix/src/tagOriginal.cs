@@ -1,6 +1,5 @@
 using System;
 using System.IO;
-using caldatec;
 
 /// <summary>
 /// Validates one element of the parsed description, with any nested elements, and records it into

@@ -10,8 +10,6 @@ using System.Security.Cryptography; //RSA暗号
 
 using System.Data; //データテーブル
 
-namespace pelrelix
-{
     internal partial class beginCertificateIssuePh1 : IDisposable
     {
 
@@ -768,4 +766,3 @@ namespace pelrelix
 
 
     }
-}

@@ -1,0 +1,120 @@
+using System;
+using System.Diagnostics;
+using System.IO;
+using System.Text;
+
+/// <summary>
+/// Runs pelrelix.exe as torderex does: the exe sits in its own folder (fileDefines keeps
+/// files/defines.db beside the exe it was started as), and Main gets the request file's path.
+/// Each test copies the exe into a fresh temp folder, so tests share no settings or store.
+/// </summary>
+public class Module1Tests : IDisposable
+{
+    private readonly string dir;
+    private readonly string exe;
+
+    public Module1Tests()
+    {
+        dir = Path.Combine(Path.GetTempPath(), "pelrelix-" + Guid.NewGuid().ToString("N"));
+        Directory.CreateDirectory(Path.Combine(dir, "bin"));
+        exe = Path.Combine(dir, "bin", "pelrelix.exe");
+        File.Copy(typeof(Module1).Assembly.Location, exe);
+    }
+
+    public void Dispose()
+    {
+        Directory.Delete(dir, true);
+    }
+
+    private static readonly bool onMono = Type.GetType("Mono.Runtime") != null;
+
+    // Exit codes are cut to 8 bits on Unix.
+    private static int exitCode(int code)
+    {
+        return Environment.OSVersion.Platform == PlatformID.Unix ? (code & 0xFF) : code;
+    }
+
+    private int run(string name, string xml, out string output)
+    {
+        string request = Path.Combine(dir, name);
+        File.WriteAllText(request, xml, new UTF8Encoding(false));
+        ProcessStartInfo psi = new ProcessStartInfo();
+        if (onMono)
+        {
+            psi.FileName = "mono";
+            psi.Arguments = "\"" + exe + "\" \"" + request + "\"";
+            psi.EnvironmentVariables["MONO_IOMAP"] = "all";
+        }
+        else
+        {
+            psi.FileName = exe;
+            psi.Arguments = "\"" + request + "\"";
+        }
+        psi.WorkingDirectory = dir;
+        psi.UseShellExecute = false;
+        psi.RedirectStandardOutput = true;
+        using (Process p = Process.Start(psi))
+        {
+            output = p.StandardOutput.ReadToEnd();
+            p.WaitForExit();
+            return p.ExitCode;
+        }
+    }
+
+    private int setup()
+    {
+        string output;
+        return run("pelrelix_InitialSetup.xml",
+            "<?xml version=\"1.0\" encoding=\"UTF-8\"?>\n" +
+            "<initialSetup>\n" +
+            "  <defines>\n" +
+            "    <manageFiles>\n" +
+            "      <directory>\\files\\</directory>\n" +
+            "      <filename>manage.db</filename>\n" +
+            "    </manageFiles>\n" +
+            "    <logFiles>\n" +
+            "      <directory>\\log\\</directory>\n" +
+            "      <filename>pelrelix</filename>\n" +
+            "      <rotation>none</rotation>\n" +
+            "    </logFiles>\n" +
+            "  </defines>\n" +
+            "</initialSetup>\n", out output);
+    }
+
+    [Fact]
+    public void InitialSetupCreatesSettingsAndEmptyStore()
+    {
+        Assert.Equal(0, setup());
+        Assert.True(File.Exists(Path.Combine(dir, "bin", "files", "defines.db")));
+        Assert.True(File.Exists(Path.Combine(dir, "bin", "files", "manage.db")));
+        Assert.True(File.Exists(Path.Combine(dir, "bin", "log", "pelrelix.log")));
+    }
+
+    [Fact]
+    public void RequestWithRefusedTagReturnsTheChecksCode()
+    {
+        Assert.Equal(0, setup());
+        string output;
+        int rc = run("pelrelix_CreateCert.xml",
+            "<beginCertificate action=\"issue\">\n  <unknownTag />\n</beginCertificate>\n", out output);
+        Assert.Equal(exitCode(3000), rc);
+        Assert.Contains("[3000]", output);
+    }
+
+    [Fact]
+    public void ListingWritesCsvOfTheStore()
+    {
+        Assert.Equal(0, setup());
+        string output;
+        string list = Path.Combine(dir, "calist");
+        int rc = run("pelrelix_List.xml",
+            "<beginCertificate action=\"list\">\n" +
+            "  <certificate type=\"CA\" />\n" +
+            "  <output>\n" +
+            "    <filename extend=\"csv\">" + list + "</filename>\n" +
+            "  </output>\n" +
+            "</beginCertificate>\n", out output);
+        Assert.Equal(0, rc);
+        Assert.Equal(new[] { "sirial number list of CA" }, File.ReadAllLines(list + ".csv"));
+    }
+}
