@@ -210,6 +210,11 @@ Public Class CreateCertMiddle03
         ' 暗号長
         issue.Keysize = Keysize
 
+        ' CSR（指定が無ければ新しい鍵を作る）
+        If Not String.IsNullOrEmpty(CSRfilename) Then
+            issue.CsrFilename = CSRfilename
+        End If
+
         ' 証明書のファイル名
         issue.CertFilename = PelrelixCertDirectoryBase & SerialString & "/" & SerialNumber.ToString()
         issue.CertExtend = "cer"

@@ -624,4 +624,197 @@ Partial Public Class Form1
         '
     End Sub
 
+    '
+    Private Sub 証明書の失効RToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles 証明書の失効RToolStripMenuItem.Click
+
+        Dim form01 As New RevocateCert01
+        Dim form02 As New RevocateCert02
+        '
+        form01.RGdata = RGdata
+        Do
+            '
+            form01.Location = Location
+            form01.ShowDialog()
+            If form01.CheckOk Then
+                Debug.WriteLine("debug 入力画面で〔確認〕が押されました。")
+                '
+                form02.TextBoxAuthority.Text = form01.ComboBoxAuthority.Text
+                form02.TextBoxRevocateDate.Text = form01.DateTimePickerRevocateDate.Value.ToString("yyyy/MM/dd HH:mm:ss")
+                form02.TextBoxReasonCode.Text = form01.ComboBoxReasonCode.Text
+                ' The ticked rows are shown with the reason and date that all of them receive.
+                form02.ListView1.Items.Clear()
+                For Each item As ListViewItem In form01.ListView1.CheckedItems
+                    Dim row As ListViewItem = CType(item.Clone(), ListViewItem)
+                    row.Checked = False
+                    row.SubItems.Add(form02.TextBoxReasonCode.Text)
+                    row.SubItems.Add(form02.TextBoxRevocateDate.Text)
+                    form02.ListView1.Items.Add(row)
+                Next
+                '
+                form02.Location = Location
+                form02.ShowDialog()
+            Else
+                Debug.WriteLine("debug 入力画面で〔キャンセル〕が押されました。")
+                Exit Do
+            End If
+            '
+        Loop Until form02.CheckOk
+
+        '
+        If form02.CheckOk Then
+            Debug.WriteLine("debug 入力確認画面で〔OK〕が押されました。")
+
+            Dim form03 As New RevocateCert03
+            '
+            form03.PelrelixExecDirectory = BIdata.BaseDirectory + BIdata.PelrelixDirectory
+            form03.PelrelixExecName = BIdata.PelrelixName
+            form03.PelrelixCertDirectoryBase = BIdata.BaseDirectory + BIdata.CertDirectory
+            form03.Issuer = form01.AuthList.SerialNumber(form01.ComboBoxAuthority.SelectedIndex)
+            form03.SerialNumber = New ArrayList
+            For Each item As ListViewItem In form01.ListView1.CheckedItems
+                form03.SerialNumber.Add(Long.Parse(item.Text))
+            Next
+            ' The reason list starts at code 1, so the index plus one is the reason code.
+            form03.ReasonCode = form01.ComboBoxReasonCode.SelectedIndex + 1
+            form03.RevocateDate = form01.DateTimePickerRevocateDate.Value
+            form03.RGdata = RGdata
+            '
+            form03.Location = New Point(Location.X + 200, Location.Y + 100)
+            form03.ShowDialog()
+            '
+            If form03.CheckOk Then
+                Debug.WriteLine("debug 実行画面が終了しました。")
+                Dim form04 As New RevocateCert04
+                form04.Location = New Point(Location.X + 200, Location.Y + 100)
+                form04.ShowDialog()
+            Else
+                Debug.WriteLine("debug 実行画面で〔キャンセル〕が押されたか、失効に失敗しました。")
+            End If
+
+            ' Serials recorded before a failure or cancel stay revoked, so the tree is redrawn in
+            ' either case to give them the revoked icons.
+            TreeViewDisplay()
+            CertTableDisplay(CLng(form03.SerialNumber.Item(0)))
+        End If
+        '
+    End Sub
+    '
+    Private Sub 失効リストの作成LToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles 失効リストの作成LToolStripMenuItem.Click
+
+        Dim form01 As New CreateX509crl01
+        '
+        form01.BIdata = BIdata
+        form01.RGdata = RGdata
+        form01.Location = Location
+        form01.ShowDialog()
+        '
+        If form01.CheckOk Then
+            Debug.WriteLine("debug 入力画面で〔確認〕が押されました。")
+
+            Dim form03 As New CreateX509crl03
+            Dim Index As Integer = form01.ComboBoxAuthority.SelectedIndex
+            '
+            form03.PelrelixExecDirectory = BIdata.BaseDirectory + BIdata.PelrelixDirectory
+            form03.PelrelixExecName = BIdata.PelrelixName
+            form03.PelrelixCertDirectoryBase = BIdata.BaseDirectory + BIdata.CertDirectory
+            '
+            Dim SerialNumberUnused As Boolean
+            Dim SerialNumberString As String
+            Dim rCount As Integer = 0
+            ' Same free-number probe as the certificate menus, here on the CRL counter.
+            Do
+                SerialNumberString = RGdata.GetString(BIdata.SerialNumberCrl, "sn")
+                If String.IsNullOrEmpty(SerialNumberString) Then
+                    SerialNumberUnused = True
+                    form03.SerialNumber = BIdata.SerialNumberCrl
+                    Exit Do
+                Else
+                    SerialNumberUnused = False
+                    BIdata.NextSerialNumberCrl()
+                End If
+                rCount += 1
+                If rCount > 10 Then Exit Do
+            Loop
+            '
+            If SerialNumberUnused Then
+                '
+                form03.Issuer = form01.AuthList.SerialNumber(Index)
+                form03.SignAlgo = form01.AuthList.SignatureAlgorithm(Index)
+                form03.ThisUpdate = form01.DateTimePickerThisUpdate.Value
+                form03.NextUpdate = DateTime.Parse(form01.TextBoxNextUpdate.Text)
+                form03.RGdata = RGdata
+                '
+                form03.Location = New Point(Location.X + 200, Location.Y + 100)
+                form03.ShowDialog()
+                '
+                If form03.CheckOk Then
+                    Debug.WriteLine("debug 実行画面が終了しました。")
+                    Dim form04 As New CreateX509crl04
+                    form04.CrlFilename = form03.CrlFilename
+                    form04.Location = New Point(Location.X + 200, Location.Y + 100)
+                    form04.ShowDialog()
+                    '
+                    BIdata.NextSerialNumberCrl()
+                    BIdata.WriteFile()
+                    Debug.WriteLine("debug 基本情報ファイルを更新しました。")
+
+                    '失効リストを表示
+                    TreeViewAddCrl(form03.SerialNumber, form03.Issuer)
+                    RevoTableDisplay(form03.SerialNumber)
+                Else
+                    Debug.WriteLine("debug 実行画面で〔キャンセル〕が押されました。")
+                    BIdata.NextSerialNumberCrl()
+                    BIdata.WriteFile()
+                    Debug.WriteLine("debug 基本情報ファイルを更新しました。")
+                End If
+            Else
+                Dim MessageStr As String = "シリアル番号に空きが見つかりませんでした。"
+                MessageStr += "処理を中止します。"
+                MessageBox.Show(MessageStr, "システムエラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            End If
+        Else
+            Debug.WriteLine("debug 入力画面で〔キャンセル〕が押されました。")
+        End If
+        '
+    End Sub
+    '
+    Private Sub ログ表示LToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ログ表示LToolStripMenuItem.Click
+
+        Debug.WriteLine("debug ログを表示します。")
+        '
+        Dim form As New DispLog
+        form.LogFilename = LOGdata.LogDirectory + LOGdata.LogName
+        form.Location = Location
+        form.ShowDialog()
+
+    End Sub
+    '
+    Private Sub ドキュメントDToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ドキュメントDToolStripMenuItem.Click
+
+        Debug.WriteLine("debug ドキュメントを表示します。")
+        ' The same help folder as the "？" links of the screens; index.htm lists their pages.
+        Dim HelpPath As String = Application.StartupPath + "/source/torderex/torderex/90_Help/index.htm"
+        Process.Start(HelpPath)
+
+    End Sub
+    '
+    Private Sub バージョン情報AToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles バージョン情報AToolStripMenuItem.Click
+
+        Debug.WriteLine("debug バージョン情報を表示します。")
+        '
+        Dim MessageStr As String = String.Format("{0} Ver{1}", My.Application.Info.ProductName, My.Application.Info.Version.ToString())
+        MessageBox.Show(MessageStr, "バージョン情報", MessageBoxButtons.OK, MessageBoxIcon.Information)
+
+    End Sub
+    '
+    Private Sub お問い合わせCToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles お問い合わせCToolStripMenuItem.Click
+
+        Debug.WriteLine("debug 連絡先を表示します。")
+        '
+        Dim form As New DispContact
+        form.Location = New Point(Location.X + 200, Location.Y + 100)
+        form.ShowDialog()
+
+    End Sub
+
 End Class

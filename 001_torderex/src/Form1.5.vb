@@ -129,6 +129,7 @@ Partial Public Class Form1
             Loop
             If mode = True Then
                 '入力内容を実行画面に引き継ぐ
+                form03.CSRfilename = form01.TextBoxFilename.Text            'CSRファイル名
                 form03.CountryName = form01.TextBoxCountryName.Text
                 form03.StateOrProvinceName = form01.TextBoxStateOrProvinceName.Text
                 form03.LocalityName = form01.TextBoxLocalityName.Text
@@ -211,6 +212,7 @@ Partial Public Class Form1
 
                 'treeview に表示された証明書を追加
                 TreeViewAddAuthority(form04.SerialNumber)
+                TreeViewAddMiddle(form04.SerialNumber, form03.Issuer)
             Else
                 System.Diagnostics.Debug.WriteLine("debug 実行画面で〔キャンセル〕が押されました。")
 
@@ -642,6 +644,259 @@ Partial Public Class Form1
                 Dim no As String
                 ' As with intermediate authorities, counter steps taken during the search are not
                 ' written to the settings file on this path.
+                no = "シリアル番号に空きが見つかりませんでした。"
+                no += "処理を中止します。"
+                MessageBox.Show(no, _
+                                "システムエラー", _
+                                MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Exit Sub
+            End If
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Issues a server certificate with the same input, confirm, execute and end flow as user
+    ''' certificates. It draws from the server serial counter and adds the result under its issuer
+    ''' in the tree.
+    ''' </summary>
+    Private Sub サーバー証明書の作成SToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) _
+        Handles サーバー証明書の作成SToolStripMenuItem.Click
+        Dim form01 As New CreateCertServer01            '入力画面（INPUT）
+        Dim form02 As New CreateCertServer02            '入力確認画面（CONFIRM）
+        Dim form03 As CreateCertServer03                '実行画面（EXECUTE）
+        Dim form04 As CreateCertServer04                '終了画面（END）
+        Dim pwlen As Integer
+
+        '入力画面で『キャンセル』ボタンが押されるまで処理を繰り返す
+        'form01の変数 RGdata を形成する
+        form01.RGdata = RGdata
+
+        '入力確認画面で『実行』ボタンが押されるまで処理を繰り返す
+        Do
+            'form01 の表示制御
+            form01.Location = Me.Location               '表示位置
+            form01.ShowDialog()                         '画面表示
+
+            '------------------------------------------------------------------------------------------------
+            '入力画面の〔確認〕ボタン処理
+            '------------------------------------------------------------------------------------------------
+            If form01.CheckOk = True Then
+                System.Diagnostics.Debug.WriteLine("debug 入力画面で〔確認〕が押されました。")
+
+                '入力画面の内容を表示画面に表示
+                'Authority
+                form02.TextBoxAuthority.Text = form01.ComboBoxAuthority.Text
+                form02.TextBoxFilename.Text = form01.TextBoxFilename.Text
+                form02.TextBoxCountryName.Text = form01.TextBoxCountryName.Text
+                form02.TextBoxStateOrProvinceName.Text = form01.TextBoxStateOrProvinceName.Text
+                form02.TextBoxLocalityName.Text = form01.TextBoxLocalityName.Text
+                form02.TextBoxStreet.Text = form01.TextBoxStreet.Text
+                form02.TextBoxPostalCode.Text = form01.TextBoxPostalCode.Text
+                form02.TextBoxOrganizationName.Text = form01.TextBoxOrganizationName.Text
+                form02.TextBoxOrganizationUnitName.Text = form01.TextBoxOrganizationUnitName.Text
+                form02.TextBoxCommonName.Text = form01.TextBoxCommonName.Text
+                form02.TextBoxJICountryName.Text = form01.TextBoxJICountryName.Text
+                form02.TextBoxJIStateOrProvinceName.Text = form01.TextBoxJIStateOrProvinceName.Text
+                form02.TextBoxJILocalityName.Text = form01.TextBoxJILocalityName.Text
+                form02.TextBoxJINumber.Text = form01.TextBoxJINumber.Text
+
+                'NotBefore, NotAfter
+                form02.TextBoxNotBefore.Text = DateTime.Parse(form01.DateTimePickerNotBefore.Value.ToString("yyyy/MM/dd 00:00:00"))
+                form02.TextBoxNotAfter.Text = DateTime.Parse(form01.DateTimePickerNotAfter.Value.ToString("yyyy/MM/dd 00:00:00"))
+
+                'CertificatePolocy
+                form02.TextBoxCertificatePolicies.Text = form01.TextBoxCertificatePolicies.Text
+                If form01.RadioButtonAnyPolicy.Checked = True Then
+                    form02.LabelAnyPolicy.Text = "● AnyPolicy"
+                    form02.LabelPolicyOID.Text = "○"
+                    form02.TextBoxPolicyOID.Text = ""
+                Else
+                    form02.LabelAnyPolicy.Text = "○ AnyPolicy"
+                    form02.LabelPolicyOID.Text = "●"
+                    form02.TextBoxPolicyOID.Text = form01.TextBoxPolicyOID.Text
+                End If
+
+                'CRLDistributionPoints
+                form02.TextBoxCRLDistributionPoints.Text = form01.TextBoxCRLDistributionPoints.Text
+
+                'AuthorityInfoAccess
+                form02.TextBoxAuthorityInfoAccess.Text = form01.TextBoxAuthorityInfoAccess.Text
+
+                ' With a CSR no key is made here, so the server type, password, key size and
+                ' provider do not apply and are shown empty.
+                If String.IsNullOrEmpty(form01.TextBoxFilename.Text) Then
+                    'ServerType
+                    form02.TextBoxServerType.Text = form01.ComboBoxServerType.Text
+
+                    'Password
+                    If String.IsNullOrEmpty(form01.TextBoxPassword.Text) Or form01.ComboBoxServerType.SelectedIndex <> 1 Then
+                        form02.TextBoxPassword.Text = ""
+                    Else
+                        pwlen = form01.TextBoxPassword.TextLength
+                        form02.TextBoxPassword.Text = StrDup(pwlen, "*")
+                    End If
+
+                    'Keysize, Provider
+                    form02.TextBoxKeysize.Text = form01.ComboBoxKeysize.Text
+                    form02.TextBoxCSP.Text = form01.ComboBoxCSP.Text
+                Else
+                    form02.TextBoxServerType.Text = ""
+                    form02.TextBoxPassword.Text = ""
+                    form02.TextBoxKeysize.Text = ""
+                    form02.TextBoxCSP.Text = ""
+                End If
+
+                'SignAlgorithm
+                form02.TextBoxSignAlgo.Text = form01.TextBoxSignAlgo.Text
+
+                '入力画面(form01)を非表示にし, 入力内容確認画面(form02)を表示する
+                form02.Location = Me.Location               '表示位置
+                form02.ShowDialog()
+            Else
+                '入力画面で『キャンセル』ボタンが押されていた場合
+                System.Diagnostics.Debug.WriteLine( _
+                    "debug 入力画面で〔キャンセル〕が押されました。")
+                Exit Do
+            End If
+        Loop Until form02.CheckOk = True
+
+        '------------------------------------------------------------------------------------------------
+        '入力確認画面の〔実行〕ボタン処理
+        '------------------------------------------------------------------------------------------------
+        If form02.CheckOk = True Then
+            System.Diagnostics.Debug.WriteLine("debug 入力確認画面で〔実行〕が押されました。")
+            form03 = New CreateCertServer03
+
+            '実行画面で必要なデータを通知する
+            form03.PelrelixExecDirectory = BIdata.BaseDirectory + BIdata.PelrelixDirectory    '実行ディレクトリ
+            form03.PelrelixExecName = BIdata.PelrelixName                                     '実行ファイル名
+            form03.PelrelixCertDirectoryBase = BIdata.BaseDirectory + BIdata.CertDirectory '認証局フォルダ
+            form03.Issuer = form01.AuthList.SerialNumber(form01.ComboBoxAuthority.SelectedIndex) '発行者
+
+            'シリアル番号を得る
+            '               mode param========================================
+            Dim cnt As Integer = 0
+            Dim mode As Boolean
+            Dim sn As String
+            ' Same free-number probe as the user certificate, here on the server counter.
+            Do
+                '空きがみつかればTrueとする
+                sn = RGdata.GetString(BIdata.SerialNumberServer, "sn")
+                If String.IsNullOrEmpty(sn) Then
+                    mode = True
+                    form03.SerialNumber = BIdata.SerialNumberServer
+                    Exit Do
+                Else
+                    mode = False
+                    BIdata.NextSerialNumberServer()
+                    cnt += 1
+                    If cnt > 10 Then Exit Do                    '一応実装. 基本ありえない
+                End If
+            Loop
+            If mode = True Then
+                '実行画面に引き継ぐ
+                form03.CSRfilename = form01.TextBoxFilename.Text            'CSRファイル名
+
+                form03.CountryName = form01.TextBoxCountryName.Text
+                form03.StateOrProvinceName = form01.TextBoxStateOrProvinceName.Text
+                form03.LocalityName = form01.TextBoxLocalityName.Text
+                form03.OrganizationName = form01.TextBoxOrganizationName.Text
+                form03.OrganizationUnitName = form01.TextBoxOrganizationUnitName.Text
+                form03.CommonName = form01.TextBoxCommonName.Text
+                form03.Street = form01.TextBoxStreet.Text
+                form03.PostalCode = form01.TextBoxPostalCode.Text
+                form03.JIcountryName = form01.TextBoxJICountryName.Text
+                form03.JIstateOrProvinceName = form01.TextBoxJIStateOrProvinceName.Text
+                form03.JIlocalityName = form01.TextBoxJILocalityName.Text
+                form03.JInumber = form01.TextBoxJINumber.Text
+
+                form03.NotBefore = form01.DateTimePickerNotBefore.Value
+                form03.NotAfter = form01.DateTimePickerNotAfter.Value
+
+                form03.CertificatePolicies = form01.TextBoxCertificatePolicies.Text
+                If form01.RadioButtonAnyPolicy.Checked = True Then
+                    form03.AnyPolicyUsed = True
+                    form03.PolicyOID = ""
+                Else
+                    form03.AnyPolicyUsed = False
+                    form03.PolicyOID = form01.TextBoxPolicyOID.Text
+                End If
+
+                form03.CRLDistributionPoints = form01.TextBoxCRLDistributionPoints.Text
+                form03.AuthorityInfoAccess = form01.TextBoxAuthorityInfoAccess.Text
+
+                '-----------------------------------------------------------------
+                'サーバーの種類 (True: IIS7用 pfx形式, False: Apache用 cer形式)
+                '-----------------------------------------------------------------
+                If form01.ComboBoxServerType.SelectedIndex = 1 Then
+                    form03.ServerType = True
+                    form03.Password = form01.TextBoxPassword.Text
+                Else
+                    form03.ServerType = False
+                    form03.Password = ""
+                End If
+
+                form03.Keysize = Integer.Parse(form01.ComboBoxKeysize.Text)
+                form03.SignAlgo = form01.TextBoxSignAlgo.Text
+                form03.ProviderName = form01.ComboBoxCSP.Text
+
+                '実行画面を表示
+                '実行支配画面にレジストリ操作用データを引き渡す
+                form03.RGdata = RGdata
+                form03.Location = New Point(Me.Location.X + 200, Me.Location.Y + 100)
+
+                form03.ShowDialog()
+
+                '実行画面からの戻り
+                If form03.CheckOk = True Then
+                    System.Diagnostics.Debug.WriteLine("debug 実行画面が終了しました。")
+
+                    '終了画面の生成と表示
+                    form04 = New CreateCertServer04
+
+                    '終了画面の表示変数のマッピング
+                    form04.Issuer = form03.Issuer
+                    form04.SerialNumber = form03.SerialNumber
+                    form04.PelrelixCertDirectoryBase = form03.PelrelixCertDirectoryBase
+                    ' The same choice as CreateCertServer03: a pfx only for IIS7 with a new key,
+                    ' otherwise a cer, with a new key beside it as a key file.
+                    If String.IsNullOrEmpty(form01.TextBoxFilename.Text) Then
+                        If form03.ServerType = True Then
+                            form04.OutExt1st = "pfx"
+                            form04.OutExt2nd = ""
+                        Else
+                            form04.OutExt1st = "cer"
+                            form04.OutExt2nd = "key"
+                        End If
+                    Else
+                        form04.OutExt1st = "cer"
+                        form04.OutExt2nd = ""
+                    End If
+
+                    form04.Location = New Point(Me.Location.X + 200, Me.Location.Y + 100)         '表示位置
+                    form04.ShowDialog()
+
+                    '基本情報ファイルを更新する
+                    BIdata.NextSerialNumberServer()
+                    BIdata.WriteFile()
+                    System.Diagnostics.Debug.WriteLine("debug 基本情報ファイルを更新しました。")
+
+                    'treeview に表示されたサーバー証明書を追加
+                    TreeViewAddServer(form04.SerialNumber, form04.Issuer)
+                    CertTableDisplay(form04.SerialNumber)
+                Else
+                    System.Diagnostics.Debug.WriteLine("debug 実行画面で〔キャンセル〕が押されました。")
+
+                    '基本情報ファイルを更新
+                    BIdata.NextSerialNumberServer()
+                    BIdata.WriteFile()
+                    System.Diagnostics.Debug.WriteLine("debug 基本情報ファイルを更新しました。")
+
+                    Exit Sub
+                End If
+            Else
+                'シリアル番号に空きが見つからない場合 SystemError
+                Dim no As String
                 no = "シリアル番号に空きが見つかりませんでした。"
                 no += "処理を中止します。"
                 MessageBox.Show(no, _

@@ -1,0 +1,134 @@
+Imports System.Text.RegularExpressions
+
+' Windows Forms under Mono serves one modal loop at a time: screens shown by tests of two classes
+' at once hang each other, so the test classes run one after another.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Revoking, the revocation list and the other menus, through the classes Form1 uses. The engine
+''' runs from a fresh temp folder holding a copy of the pelrelix.exe that the torderex build puts
+''' in its bin folder.
+''' </summary>
+Public Class RevokeCrlTests
+    Implements IDisposable
+
+    Private ReadOnly dir As String = Path.Combine(Path.GetTempPath(), "torderex-" + Guid.NewGuid().ToString("N"))
+    Private ReadOnly bin As String
+
+    Public Sub New()
+        ' <tests>/bin/<config>/net48 -> <src>/bin/<config>/net48/bin/pelrelix.exe
+        Dim net As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
+        Dim engine As String = Path.Combine(net.Parent.Parent.Parent.Parent.FullName, "src", "bin", net.Parent.Name, net.Name, "bin", "pelrelix.exe")
+        bin = Path.Combine(dir, "bin") + "/"
+        Directory.CreateDirectory(bin)
+        File.Copy(engine, bin + "pelrelix.exe")
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Directory.Delete(dir, True)
+    End Sub
+
+    ' 初期化して、ルート認証局 1 と個人証明書 101 を発行する
+    Private Sub SetupRootAndUser()
+        Dim init As New torderex.pelrelixInitialSetup
+        init.PelrelixExecDirectory = bin
+        init.PelrelixExecName = "pelrelix.exe"
+        init.PelrelixManageDirectory = "/files/"
+        init.PelrelixManageName = "Serial.db"
+        init.PelrelixLogDirectory = "/log/"
+        init.PelrelixLogName = "torderex.log"
+        Assert.Equal(0, init.sendCommand())
+        For Each serial As Long In {1L, 101L}
+            Dim issue As New torderex.pelrelixCertIssue
+            issue.PelrelixExecDirectory = bin
+            issue.SerialNumber = serial
+            issue.SignatureAlgorithm = "SHA-256"
+            issue.Issuer = If(serial = 1, 0, 1)
+            issue.NotBefore = Date.Today.AddDays(-1)
+            issue.NotAfter = Date.Today.AddYears(1)
+            issue.Country = "JP"
+            issue.Organization = "Test"
+            issue.CommonName = "cn" + serial.ToString()
+            issue.BasicConst = (serial = 1)
+            issue.ProviderName = "Microsoft Enhanced RSA and AES Cryptographic Provider"
+            issue.Keysize = 1024
+            issue.CertFilename = Path.Combine(dir, serial.ToString())
+            issue.CertExtend = "cer"
+            Assert.Equal(0, issue.sendCommand())
+        Next
+    End Sub
+
+    Private Function Revoke(ByVal serial As Long) As Integer
+        Dim revocate As New torderex.pelrelixCertRevocate
+        revocate.PelrelixExecDirectory = bin
+        revocate.SerialNumber = serial
+        revocate.ReasonCode = 1
+        revocate.RevocateDate = DateTime.Now.AddSeconds(-5)
+        Return revocate.sendCommand()
+    End Function
+
+    <Fact>
+    Public Sub EngineRevokesACertificateOnlyOnce()
+        SetupRootAndUser()
+        Assert.Equal(0, Revoke(101))
+        Assert.NotEqual(0, Revoke(101))
+    End Sub
+
+    <Fact>
+    Public Sub CrlExecuteStepWritesAndRecordsTheList()
+        SetupRootAndUser()
+        Assert.Equal(0, Revoke(101))
+        Dim rg As New torderex.RegistData(dir + "/", "Registry")
+        Dim form03 As New torderex.CreateX509crl03
+        form03.RGdata = rg
+        form03.PelrelixExecDirectory = bin
+        form03.PelrelixExecName = "pelrelix.exe"
+        form03.PelrelixCertDirectoryBase = dir + "/certificate/"
+        form03.SerialNumber = 5001
+        form03.Issuer = 1
+        form03.SignAlgo = "SHA-256"
+        form03.ThisUpdate = DateTime.Now
+        form03.NextUpdate = DateTime.Today.AddMonths(1)
+        form03.ShowDialog()
+        Assert.True(form03.CheckOk)
+        Assert.True(File.Exists(dir + "/certificate/5001/5001.crl"))
+        Assert.Equal("CR", rg.GetCertType(5001))
+        Assert.Equal(New Long() {5001}, rg.GetCRLlist(1))
+        Assert.Equal(form03.NextUpdate, DateTime.Parse(rg.GetString(5001, "rn")))
+    End Sub
+
+    <Fact>
+    Public Sub CrlInputKeepsOkOffWithoutAuthority()
+        Dim form01 As New torderex.CreateX509crl01
+        form01.RGdata = New torderex.RegistData(dir + "/", "Registry")
+        form01.Show()
+        Application.DoEvents()
+        Assert.False(form01.ButtonOK.Enabled)
+        form01.Close()
+    End Sub
+
+    <Fact>
+    Public Sub LogDisplayShowsTheLinesWritten()
+        Dim log As New torderex.LogFile
+        log.LogDirectory = dir + "/log/"
+        log.Logout("証明書を失効しました。")
+        Dim form As New torderex.DispLog
+        form.LogFilename = log.LogDirectory + log.LogName
+        form.Show()
+        Assert.Contains("証明書を失効しました。", form.TextBoxLog.Text)
+        form.Close()
+    End Sub
+
+    <Fact>
+    Public Sub EveryHelpPageTheProgramOpensIsInTheOutput()
+        ' String literals sit in the program as UTF-16, at either byte alignment.
+        Dim exe As Byte() = File.ReadAllBytes(GetType(torderex.LogFile).Assembly.Location)
+        Dim strings As String = System.Text.Encoding.Unicode.GetString(exe) + System.Text.Encoding.Unicode.GetString(exe, 1, exe.Length - 1)
+        Dim pages = Regex.Matches(strings, "[A-Za-z0-9_]+\.htm").Cast(Of Match)().Select(Function(m) m.Value).Distinct().ToList()
+        Assert.Contains("index.htm", pages)
+        For Each page In pages
+            Assert.True(File.Exists(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "source/torderex/torderex/90_Help", page)), page)
+        Next
+    End Sub
+
+End Class
