@@ -150,6 +150,7 @@ Public Class FirstStartTests
         Dim bin As String = dir + "/bin/"
         Directory.CreateDirectory(bin)
         File.Copy(engine, bin + "pelrelix.exe")
+        File.Copy(Path.Combine(Path.GetDirectoryName(engine), "BouncyCastle.Cryptography.dll"), bin + "BouncyCastle.Cryptography.dll")
         Dim init As New torderex.pelrelixInitialSetup
         init.PelrelixExecDirectory = bin
         init.PelrelixExecName = "pelrelix.exe"

@@ -20,6 +20,7 @@ Public Class MiddleUserTests
         bin = Path.Combine(dir, "bin") + "/"
         Directory.CreateDirectory(bin)
         File.Copy(engine, bin + "pelrelix.exe")
+        File.Copy(Path.Combine(Path.GetDirectoryName(engine), "BouncyCastle.Cryptography.dll"), bin + "BouncyCastle.Cryptography.dll")
         rg = New torderex.RegistData(dir + "/", "Registry")
     End Sub
 

@@ -33,6 +33,7 @@ Public Class ServerTests
         bin = Path.Combine(dir, "bin") + "/"
         Directory.CreateDirectory(bin)
         File.Copy(engine, bin + "pelrelix.exe")
+        File.Copy(Path.Combine(Path.GetDirectoryName(engine), "BouncyCastle.Cryptography.dll"), bin + "BouncyCastle.Cryptography.dll")
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose

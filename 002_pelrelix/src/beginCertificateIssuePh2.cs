@@ -1,8 +1,13 @@
 using System;
+using System.Collections.Generic;
 using System.IO;
 using System.Runtime.InteropServices;
 using System.Security.Cryptography;
 using System.Security.Cryptography.X509Certificates;
+using Org.BouncyCastle.Asn1.Pkcs;
+using Org.BouncyCastle.Crypto;
+using Org.BouncyCastle.Pkcs;
+using Org.BouncyCastle.Security;
 
 /// <summary>
 /// Issues one certificate per issueCert call from the items that beginCertificateIssuePh1 stacked:
@@ -1527,12 +1532,15 @@ class beginCertificateIssuePh2 : IDisposable
             if (fileType == 0 || fileType == 1)
             {
                 outName = fileName + (fileType == 0 ? ".p12" : ".pfx");
-                X509Certificate2Collection col = new X509Certificate2Collection();
-                X509Certificate2 cert = new X509Certificate2(certificate);
-                if (subjectKey != null && subjectKey.getProvider() != null)
-                {
-                    cert = cert.CopyWithPrivateKey(subjectKey.getProvider());
-                }
+                // Mono の X509Certificate2Collection.Export は最後の一枚と鍵しか書き出さないので
+                // BouncyCastle で書く。鍵も証明書も 3DES で暗号化する (Mono も OpenSSL 3 も読める)
+                Pkcs12Store store = new Pkcs12StoreBuilder()
+                    .SetKeyAlgorithm(PkcsObjectIdentifiers.PbeWithShaAnd3KeyTripleDesCbc)
+                    .SetCertAlgorithm(PkcsObjectIdentifiers.PbeWithShaAnd3KeyTripleDesCbc)
+                    .Build();
+                // 発行した証明書を先頭に、withCertificate の証明書を続ける
+                List<X509CertificateEntry> chain = new List<X509CertificateEntry>();
+                chain.Add(new X509CertificateEntry(DotNetUtilities.FromX509Certificate(new X509Certificate2(certificate))));
                 imWit.resetIndex();
                 while (imWit.getItem() != null)
                 {
@@ -1541,14 +1549,25 @@ class beginCertificateIssuePh2 : IDisposable
                         byte[] wrs = fds.getArray(imWit.getInt64(), "CE");
                         if (wrs != null)
                         {
-                            col.Add(new X509Certificate2(wrs));
+                            chain.Add(new X509CertificateEntry(DotNetUtilities.FromX509Certificate(new X509Certificate2(wrs))));
                         }
                     }
                     imWit.nextIndex();
                 }
-                // 発行した証明書は最後に入れる (Mono は最後の一枚と鍵だけを書き出す)
-                col.Add(cert);
-                File.WriteAllBytes(outName, col.Export(X509ContentType.Pkcs12, password));
+                if (subjectKey != null && subjectKey.getProvider() != null)
+                {
+                    AsymmetricKeyParameter key = DotNetUtilities.GetKeyPair(subjectKey.getProvider()).Private;
+                    store.SetKeyEntry(valueSerialNumber.ToString(), new AsymmetricKeyEntry(key), chain.ToArray());
+                }
+                else
+                {
+                    // 鍵がないときは証明書だけ
+                    store.SetCertificateEntry(valueSerialNumber.ToString(), chain[0]);
+                }
+                using (FileStream fs = new FileStream(outName, FileMode.Create))
+                {
+                    store.Save(fs, password.ToCharArray(), new SecureRandom());
+                }
             }
             else
             {

@@ -30,6 +30,7 @@ public class ImportTests : IDisposable
         string exe = Path.Combine(dir, name, "bin", "pelrelix.exe");
         Directory.CreateDirectory(Path.GetDirectoryName(exe));
         File.Copy(typeof(Module1).Assembly.Location, exe);
+        File.Copy(typeof(Org.BouncyCastle.Pkcs.Pkcs12Store).Assembly.Location, Path.Combine(Path.GetDirectoryName(exe), "BouncyCastle.Cryptography.dll"));
         Assert.Equal(0, Run(exe,
             "<initialSetup><defines><manageFiles><directory>\\files\\</directory><filename>manage.db</filename></manageFiles>" +
             "<logFiles><directory>\\log\\</directory><filename>pelrelix</filename><rotation>none</rotation></logFiles></defines></initialSetup>"));

@@ -29,6 +29,7 @@ public class IssueTests : IDisposable
     {
         Directory.CreateDirectory(Path.Combine(dir, "bin"));
         File.Copy(typeof(Module1).Assembly.Location, Path.Combine(dir, "bin", "pelrelix.exe"));
+        File.Copy(typeof(Org.BouncyCastle.Pkcs.Pkcs12Store).Assembly.Location, Path.Combine(dir, "bin", "BouncyCastle.Cryptography.dll"));
         Assert.Equal(0, Run("setup.xml",
             "<initialSetup><defines><manageFiles><directory>\\files\\</directory><filename>manage.db</filename></manageFiles>" +
             "<logFiles><directory>\\log\\</directory><filename>pelrelix</filename><rotation>none</rotation></logFiles></defines></initialSetup>"));
@@ -64,10 +65,27 @@ public class IssueTests : IDisposable
     }
 
     /// <summary>
-    /// The request of pelrelixCertIssue.sendCommand: a new 1024-bit key, or the csr file when csr is
-    /// set; output "cer", or "p12" with a password.
+    /// Runs openssl in the test folder and returns what it printed.
     /// </summary>
-    int Issue(long serial, long issuer, string cn, bool ca, string extend = "cer", string password = null, string csr = null)
+    string Openssl(string args)
+    {
+        ProcessStartInfo psi = new ProcessStartInfo("openssl", args);
+        psi.WorkingDirectory = dir;
+        psi.UseShellExecute = false;
+        psi.RedirectStandardOutput = true;
+        using (Process p = Process.Start(psi))
+        {
+            string output = p.StandardOutput.ReadToEnd();
+            p.WaitForExit();
+            return output;
+        }
+    }
+
+    /// <summary>
+    /// The request of pelrelixCertIssue.sendCommand: a new 1024-bit key, or the csr file when csr is
+    /// set; output "cer", or "p12" with a password; withCertificate naming withCert when not 0.
+    /// </summary>
+    int Issue(long serial, long issuer, string cn, bool ca, string extend = "cer", string password = null, string csr = null, long withCert = 0)
     {
         string x = "<?xml version=\"1.0\" encoding=\"UTF-8\"?>\n<beginCertificate action=\"issue\">\n  <certificate>\n" +
             "    <version>v3</version>\n    <serialNumber>" + serial + "</serialNumber>\n" +
@@ -86,6 +104,7 @@ public class IssueTests : IDisposable
             "      <certificatePolicies>\n        <policyInfo>\n          <policyOID>1.2.392.1</policyOID>\n" +
             "          <CPSuri>http://example.jp/cps</CPSuri>\n        </policyInfo>\n      </certificatePolicies>\n" +
             "    </extensions>\n  </certificate>\n" +
+            (withCert == 0 ? "" : "  <withCertificate>\n    <serialNumber>" + withCert + "</serialNumber>\n  </withCertificate>\n") +
             (csr == null
                 ? "  <subjectPrivatekey key=\"create\">\n    <cryptographicProviderNames ProviderType=\"PROV_RSA_FULL\">\n" +
                   "      Microsoft Base Cryptographic Provider v1.0\n    </cryptographicProviderNames>\n    <keySize>1024</keySize>\n  </subjectPrivatekey>\n"
@@ -150,6 +169,21 @@ public class IssueTests : IDisposable
         X509Certificate2 user = new X509Certificate2(Path.Combine(dir, "3.p12"), "pass123");
         Assert.True(user.HasPrivateKey);
         Assert.True(SignedBy(user.RawData, Cer(1)));
+    }
+
+    [Fact]
+    public void PersonalP12CarriesTheWithCertificateChain()
+    {
+        Assert.Equal(0, Issue(1, 0, "Test Root CA", true));
+        Assert.Equal(0, Issue(3, 1, "Taro", false, "p12", "pass123", withCert: 1));
+
+        string certs = Openssl("pkcs12 -in 3.p12 -passin pass:pass123 -nokeys");
+        Assert.Contains("subject=C = JP, O = Test Org, CN = Taro", certs);
+        Assert.Contains("subject=C = JP, O = Test Org, CN = Test Root CA", certs);
+        // The one certificate that X509Certificate2 (torderex, the import) reads is the issued one.
+        X509Certificate2 user = new X509Certificate2(Path.Combine(dir, "3.p12"), "pass123");
+        Assert.Equal("CN=Taro, O=Test Org, C=JP", user.Subject);
+        Assert.True(user.HasPrivateKey);
     }
 
     [Fact]
