@@ -121,18 +121,21 @@ Partial Public Class Form1
         '
         'ルート認証局の構築BToolStripMenuItem
         '
+        Me.ルート認証局の構築BToolStripMenuItem.Enabled = False
         Me.ルート認証局の構築BToolStripMenuItem.Name = "ルート認証局の構築BToolStripMenuItem"
         Me.ルート認証局の構築BToolStripMenuItem.Size = New System.Drawing.Size(243, 24)
         Me.ルート認証局の構築BToolStripMenuItem.Text = "ルート認証局の構築 (&B)"
         '
         '中間認証局の構築NToolStripMenuItem
         '
+        Me.中間認証局の構築NToolStripMenuItem.Enabled = False
         Me.中間認証局の構築NToolStripMenuItem.Name = "中間認証局の構築NToolStripMenuItem"
         Me.中間認証局の構築NToolStripMenuItem.Size = New System.Drawing.Size(243, 24)
         Me.中間認証局の構築NToolStripMenuItem.Text = "中間認証局の構築 (&N)"
         '
         '認証局のインポートIToolStripMenuItem
         '
+        Me.認証局のインポートIToolStripMenuItem.Enabled = False
         Me.認証局のインポートIToolStripMenuItem.Name = "認証局のインポートIToolStripMenuItem"
         Me.認証局のインポートIToolStripMenuItem.Size = New System.Drawing.Size(243, 24)
         Me.認証局のインポートIToolStripMenuItem.Text = "認証局のインポート (&I)"
@@ -144,12 +147,14 @@ Partial Public Class Form1
         '
         '個人証明書の作成UToolStripMenuItem
         '
+        Me.個人証明書の作成UToolStripMenuItem.Enabled = False
         Me.個人証明書の作成UToolStripMenuItem.Name = "個人証明書の作成UToolStripMenuItem"
         Me.個人証明書の作成UToolStripMenuItem.Size = New System.Drawing.Size(243, 24)
         Me.個人証明書の作成UToolStripMenuItem.Text = "個人証明書の作成 (&U)"
         '
         'サーバー証明書の作成SToolStripMenuItem
         '
+        Me.サーバー証明書の作成SToolStripMenuItem.Enabled = False
         Me.サーバー証明書の作成SToolStripMenuItem.Name = "サーバー証明書の作成SToolStripMenuItem"
         Me.サーバー証明書の作成SToolStripMenuItem.Size = New System.Drawing.Size(243, 24)
         Me.サーバー証明書の作成SToolStripMenuItem.Text = "サーバー証明書の作成 (&S)"
@@ -161,12 +166,14 @@ Partial Public Class Form1
         '
         '証明書の失効RToolStripMenuItem
         '
+        Me.証明書の失効RToolStripMenuItem.Enabled = False
         Me.証明書の失効RToolStripMenuItem.Name = "証明書の失効RToolStripMenuItem"
         Me.証明書の失効RToolStripMenuItem.Size = New System.Drawing.Size(243, 24)
         Me.証明書の失効RToolStripMenuItem.Text = "証明書の失効 (&R)"
         '
         '失効リストの作成LToolStripMenuItem
         '
+        Me.失効リストの作成LToolStripMenuItem.Enabled = False
         Me.失効リストの作成LToolStripMenuItem.Name = "失効リストの作成LToolStripMenuItem"
         Me.失効リストの作成LToolStripMenuItem.Size = New System.Drawing.Size(243, 24)
         Me.失効リストの作成LToolStripMenuItem.Text = "失効リストの作成 (&L)"
@@ -191,6 +198,7 @@ Partial Public Class Form1
         '
         'ログ表示LToolStripMenuItem
         '
+        Me.ログ表示LToolStripMenuItem.Enabled = False
         Me.ログ表示LToolStripMenuItem.Name = "ログ表示LToolStripMenuItem"
         Me.ログ表示LToolStripMenuItem.Size = New System.Drawing.Size(193, 24)
         Me.ログ表示LToolStripMenuItem.Text = "ログ表示 (&L)"
