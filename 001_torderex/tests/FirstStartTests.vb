@@ -10,16 +10,12 @@ Public Class FirstStartTests
     Implements IDisposable
 
     Private ReadOnly startup As String = Application.StartupPath
-    Private ReadOnly engine As String
     Private ReadOnly dir As String = Path.Combine(Path.GetTempPath(), "torderex-" + Guid.NewGuid().ToString("N"))
 
     Public Sub New()
-        ' <tests>/bin/<config>/net48 -> <src>/bin/<config>/net48/bin/pelrelix.exe
-        Dim net As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
-        engine = Path.Combine(net.Parent.Parent.Parent.Parent.FullName, "src", "bin", net.Parent.Name, net.Name, "bin", "pelrelix.exe")
         Cleanup()
         Directory.CreateDirectory(Path.Combine(startup, "bin"))
-        File.Copy(engine, Path.Combine(startup, "bin", "pelrelix.exe"), True)
+        File.Copy(EnginePath(), Path.Combine(startup, "bin", "pelrelix.exe"), True)
         Directory.CreateDirectory(dir)
     End Sub
 
@@ -148,17 +144,8 @@ Public Class FirstStartTests
     <Fact>
     Public Sub RootAuthorityIsIssuedSelfSignedAndRecorded()
         Dim bin As String = dir + "/bin/"
-        Directory.CreateDirectory(bin)
-        File.Copy(engine, bin + "pelrelix.exe")
-        File.Copy(Path.Combine(Path.GetDirectoryName(engine), "BouncyCastle.Cryptography.dll"), bin + "BouncyCastle.Cryptography.dll")
-        Dim init As New torderex.pelrelixInitialSetup
-        init.PelrelixExecDirectory = bin
-        init.PelrelixExecName = "pelrelix.exe"
-        init.PelrelixManageDirectory = "/files/"
-        init.PelrelixManageName = "Serial.db"
-        init.PelrelixLogDirectory = "/log/"
-        init.PelrelixLogName = "torderex.log"
-        Assert.Equal(0, init.sendCommand())
+        Call CopyEngine(bin)
+        Call InitialSetup(bin)
 
         Dim rg As New torderex.RegistData(dir + "/files/", "Registry")
         Dim form03 As New torderex.CreateCertRoot03

@@ -14,13 +14,8 @@ Public Class MiddleUserTests
     Private ReadOnly rg As torderex.RegistData
 
     Public Sub New()
-        ' <tests>/bin/<config>/net48 -> <src>/bin/<config>/net48/bin/pelrelix.exe
-        Dim net As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
-        Dim engine As String = Path.Combine(net.Parent.Parent.Parent.Parent.FullName, "src", "bin", net.Parent.Name, net.Name, "bin", "pelrelix.exe")
         bin = Path.Combine(dir, "bin") + "/"
-        Directory.CreateDirectory(bin)
-        File.Copy(engine, bin + "pelrelix.exe")
-        File.Copy(Path.Combine(Path.GetDirectoryName(engine), "BouncyCastle.Cryptography.dll"), bin + "BouncyCastle.Cryptography.dll")
+        Call CopyEngine(bin)
         rg = New torderex.RegistData(dir + "/", "Registry")
     End Sub
 
@@ -45,14 +40,7 @@ Public Class MiddleUserTests
 
     ' 初期化して、ルート認証局 1 を発行し登録する (ルート認証局の構築と同じ記録)
     Private Sub SetupRoot()
-        Dim init As New torderex.pelrelixInitialSetup
-        init.PelrelixExecDirectory = bin
-        init.PelrelixExecName = "pelrelix.exe"
-        init.PelrelixManageDirectory = "/files/"
-        init.PelrelixManageName = "Serial.db"
-        init.PelrelixLogDirectory = "/log/"
-        init.PelrelixLogName = "torderex.log"
-        Assert.Equal(0, init.sendCommand())
+        Call InitialSetup(bin)
         Dim root As New torderex.pelrelixCertIssue
         root.PelrelixExecDirectory = bin
         root.SerialNumber = 1
@@ -174,14 +162,7 @@ Public Class MiddleUserTests
         Assert.Equal(New X509Certificate2(Path.Combine(dir, "root.cer")).NotAfter, notAfter)
 
         ' 実行画面 (ハンドラーと同じ引き継ぎ)
-        Dim init As New torderex.pelrelixInitialSetup
-        init.PelrelixExecDirectory = bin
-        init.PelrelixExecName = "pelrelix.exe"
-        init.PelrelixManageDirectory = "/files/"
-        init.PelrelixManageName = "Serial.db"
-        init.PelrelixLogDirectory = "/log/"
-        init.PelrelixLogName = "torderex.log"
-        Assert.Equal(0, init.sendCommand())
+        Call InitialSetup(bin)
         Dim form03 As New torderex.ImportCertMiddle03
         form03.RGdata = rg
         form03.PelrelixExecDirectory = bin

@@ -16,13 +16,8 @@ Public Class RevokeCrlTests
     Private ReadOnly bin As String
 
     Public Sub New()
-        ' <tests>/bin/<config>/net48 -> <src>/bin/<config>/net48/bin/pelrelix.exe
-        Dim net As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
-        Dim engine As String = Path.Combine(net.Parent.Parent.Parent.Parent.FullName, "src", "bin", net.Parent.Name, net.Name, "bin", "pelrelix.exe")
         bin = Path.Combine(dir, "bin") + "/"
-        Directory.CreateDirectory(bin)
-        File.Copy(engine, bin + "pelrelix.exe")
-        File.Copy(Path.Combine(Path.GetDirectoryName(engine), "BouncyCastle.Cryptography.dll"), bin + "BouncyCastle.Cryptography.dll")
+        Call CopyEngine(bin)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -31,14 +26,7 @@ Public Class RevokeCrlTests
 
     ' 初期化して、ルート認証局 1 と個人証明書 101 を発行する
     Private Sub SetupRootAndUser()
-        Dim init As New torderex.pelrelixInitialSetup
-        init.PelrelixExecDirectory = bin
-        init.PelrelixExecName = "pelrelix.exe"
-        init.PelrelixManageDirectory = "/files/"
-        init.PelrelixManageName = "Serial.db"
-        init.PelrelixLogDirectory = "/log/"
-        init.PelrelixLogName = "torderex.log"
-        Assert.Equal(0, init.sendCommand())
+        Call InitialSetup(bin)
         For Each serial As Long In {1L, 101L}
             Dim issue As New torderex.pelrelixCertIssue
             issue.PelrelixExecDirectory = bin

@@ -27,13 +27,8 @@ Public Class ServerTests
         "C0DED311055A2DCFC481DCB8B4F68C7E2F5F64A966E0C2B983FD72292F04788C5194818579C10A1D0ECB0D113399B2BB67433387C35B461CB1444E815E8C21664D434B6153247483CAF12A6D9E6EEEF8795920DFA5AA0A5EF9B41928F6EAF98C6F3136FB84F3148387FAB6561070A6CA6373050EC253B140BAE8908061C92805"
 
     Public Sub New()
-        ' <tests>/bin/<config>/net48 -> <src>/bin/<config>/net48/bin/pelrelix.exe
-        Dim net As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
-        Dim engine As String = Path.Combine(net.Parent.Parent.Parent.Parent.FullName, "src", "bin", net.Parent.Name, net.Name, "bin", "pelrelix.exe")
         bin = Path.Combine(dir, "bin") + "/"
-        Directory.CreateDirectory(bin)
-        File.Copy(engine, bin + "pelrelix.exe")
-        File.Copy(Path.Combine(Path.GetDirectoryName(engine), "BouncyCastle.Cryptography.dll"), bin + "BouncyCastle.Cryptography.dll")
+        Call CopyEngine(bin)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -47,14 +42,7 @@ Public Class ServerTests
     <Fact>
     Public Sub ServerCertificateFromCsrCarriesItsKeyAndVerifiesAgainstTheRoot()
         ' 初期化して、ルート認証局 1 を発行する
-        Dim init As New torderex.pelrelixInitialSetup
-        init.PelrelixExecDirectory = bin
-        init.PelrelixExecName = "pelrelix.exe"
-        init.PelrelixManageDirectory = "/files/"
-        init.PelrelixManageName = "Serial.db"
-        init.PelrelixLogDirectory = "/log/"
-        init.PelrelixLogName = "torderex.log"
-        Assert.Equal(0, init.sendCommand())
+        Call InitialSetup(bin)
         Dim root As New torderex.pelrelixCertIssue
         root.PelrelixExecDirectory = bin
         root.SerialNumber = 1

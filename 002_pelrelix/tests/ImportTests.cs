@@ -27,10 +27,7 @@ public class ImportTests : IDisposable
     /// </summary>
     string Engine(string name)
     {
-        string exe = Path.Combine(dir, name, "bin", "pelrelix.exe");
-        Directory.CreateDirectory(Path.GetDirectoryName(exe));
-        File.Copy(typeof(Module1).Assembly.Location, exe);
-        File.Copy(typeof(Org.BouncyCastle.Pkcs.Pkcs12Store).Assembly.Location, Path.Combine(Path.GetDirectoryName(exe), "BouncyCastle.Cryptography.dll"));
+        string exe = EngineProcess.Copy(Path.Combine(dir, name, "bin"));
         Assert.Equal(0, Run(exe,
             "<initialSetup><defines><manageFiles><directory>\\files\\</directory><filename>manage.db</filename></manageFiles>" +
             "<logFiles><directory>\\log\\</directory><filename>pelrelix</filename><rotation>none</rotation></logFiles></defines></initialSetup>"));
@@ -46,27 +43,7 @@ public class ImportTests : IDisposable
 
     int Run(string exe, string xml)
     {
-        string request = Path.Combine(dir, "pelrelix_request.xml");
-        File.WriteAllText(request, xml);
-        ProcessStartInfo psi = new ProcessStartInfo(exe, "\"" + request + "\"");
-        if (Type.GetType("Mono.Runtime") != null)
-        {
-            psi = new ProcessStartInfo("mono", "\"" + exe + "\" \"" + request + "\"");
-            psi.EnvironmentVariables["MONO_IOMAP"] = "all";
-        }
-        if (card != null)
-        {
-            psi.EnvironmentVariables["PELRELIX_JPKI_CARD"] = card;
-            psi.EnvironmentVariables["PELRELIX_JPKI_PIN"] = "1234";
-        }
-        psi.UseShellExecute = false;
-        psi.RedirectStandardOutput = true;
-        using (Process p = Process.Start(psi))
-        {
-            lastOutput = p.StandardOutput.ReadToEnd();
-            p.WaitForExit();
-            return p.ExitCode;
-        }
+        return EngineProcess.Run(exe, Path.Combine(dir, "pelrelix_request.xml"), xml, out lastOutput, card);
     }
 
     /// <summary>

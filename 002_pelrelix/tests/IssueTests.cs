@@ -27,9 +27,7 @@ public class IssueTests : IDisposable
 
     public IssueTests()
     {
-        Directory.CreateDirectory(Path.Combine(dir, "bin"));
-        File.Copy(typeof(Module1).Assembly.Location, Path.Combine(dir, "bin", "pelrelix.exe"));
-        File.Copy(typeof(Org.BouncyCastle.Pkcs.Pkcs12Store).Assembly.Location, Path.Combine(dir, "bin", "BouncyCastle.Cryptography.dll"));
+        EngineProcess.Copy(Path.Combine(dir, "bin"));
         Assert.Equal(0, Run("setup.xml",
             "<initialSetup><defines><manageFiles><directory>\\files\\</directory><filename>manage.db</filename></manageFiles>" +
             "<logFiles><directory>\\log\\</directory><filename>pelrelix</filename><rotation>none</rotation></logFiles></defines></initialSetup>"));
@@ -45,23 +43,8 @@ public class IssueTests : IDisposable
     /// </summary>
     int Run(string name, string xml)
     {
-        string request = Path.Combine(dir, name);
-        string exe = Path.Combine(dir, "bin", "pelrelix.exe");
-        File.WriteAllText(request, xml);
-        ProcessStartInfo psi = new ProcessStartInfo(exe, "\"" + request + "\"");
-        if (Type.GetType("Mono.Runtime") != null)
-        {
-            psi = new ProcessStartInfo("mono", "\"" + exe + "\" \"" + request + "\"");
-            psi.EnvironmentVariables["MONO_IOMAP"] = "all";
-        }
-        psi.UseShellExecute = false;
-        psi.RedirectStandardOutput = true;
-        using (Process p = Process.Start(psi))
-        {
-            p.StandardOutput.ReadToEnd();
-            p.WaitForExit();
-            return p.ExitCode;
-        }
+        string output;
+        return EngineProcess.Run(Path.Combine(dir, "bin", "pelrelix.exe"), Path.Combine(dir, name), xml, out output);
     }
 
     /// <summary>

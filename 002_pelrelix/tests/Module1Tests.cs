@@ -1,7 +1,5 @@
 using System;
-using System.Diagnostics;
 using System.IO;
-using System.Text;
 
 /// <summary>
 /// Runs pelrelix.exe as torderex does: the exe sits in its own folder (fileDefines keeps
@@ -16,17 +14,13 @@ public class Module1Tests : IDisposable
     public Module1Tests()
     {
         dir = Path.Combine(Path.GetTempPath(), "pelrelix-" + Guid.NewGuid().ToString("N"));
-        Directory.CreateDirectory(Path.Combine(dir, "bin"));
-        exe = Path.Combine(dir, "bin", "pelrelix.exe");
-        File.Copy(typeof(Module1).Assembly.Location, exe);
+        exe = EngineProcess.Copy(Path.Combine(dir, "bin"));
     }
 
     public void Dispose()
     {
         Directory.Delete(dir, true);
     }
-
-    private static readonly bool onMono = Type.GetType("Mono.Runtime") != null;
 
     // Exit codes are cut to 8 bits on Unix.
     private static int exitCode(int code)
@@ -36,29 +30,7 @@ public class Module1Tests : IDisposable
 
     private int run(string name, string xml, out string output)
     {
-        string request = Path.Combine(dir, name);
-        File.WriteAllText(request, xml, new UTF8Encoding(false));
-        ProcessStartInfo psi = new ProcessStartInfo();
-        if (onMono)
-        {
-            psi.FileName = "mono";
-            psi.Arguments = "\"" + exe + "\" \"" + request + "\"";
-            psi.EnvironmentVariables["MONO_IOMAP"] = "all";
-        }
-        else
-        {
-            psi.FileName = exe;
-            psi.Arguments = "\"" + request + "\"";
-        }
-        psi.WorkingDirectory = dir;
-        psi.UseShellExecute = false;
-        psi.RedirectStandardOutput = true;
-        using (Process p = Process.Start(psi))
-        {
-            output = p.StandardOutput.ReadToEnd();
-            p.WaitForExit();
-            return p.ExitCode;
-        }
+        return EngineProcess.Run(exe, Path.Combine(dir, name), xml, out output);
     }
 
     private int setup()
