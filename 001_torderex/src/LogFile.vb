@@ -31,7 +31,7 @@ Public Class LogFile
         End If
         'ログ出力
         Dim ProcId As Integer = Process.GetCurrentProcess.Id
-        Dim writeStr As String = DateTime.Now.ToString("yyyy/MM/dd hh:mm:ss (") + ProcId.ToString + ") " + LogMsg
+        Dim writeStr As String = DateTime.Now.ToString("yyyy/MM/dd HH:mm:ss (") + ProcId.ToString + ") " + LogMsg
         ' Joined without a separator, so LogDirectory must end with one.
         Dim FullLogPath As String = LogDirectory + LogName
         ' Opens in append mode and closes on every call, so earlier lines are kept.

@@ -23,21 +23,6 @@ Public Class MiddleUserTests
         Directory.Delete(dir, True)
     End Sub
 
-    Private Function openssl(ByVal args As String) As String
-        Dim psi As New ProcessStartInfo("openssl", args)
-        psi.WorkingDirectory = dir
-        psi.UseShellExecute = False
-        psi.RedirectStandardOutput = True
-        psi.RedirectStandardError = True
-        Using p As Process = Process.Start(psi)
-            Dim output As String = p.StandardOutput.ReadToEnd()
-            p.StandardError.ReadToEnd()
-            p.WaitForExit()
-            Assert.Equal(0, p.ExitCode)
-            Return output
-        End Using
-    End Function
-
     ' 初期化して、ルート認証局 1 を発行し登録する (ルート認証局の構築と同じ記録)
     Private Sub SetupRoot()
         Call InitialSetup(bin)
@@ -82,8 +67,8 @@ Public Class MiddleUserTests
     <Fact>
     Public Sub IntermediateFromCsrCarriesItsKeyAndVerifiesAgainstTheRoot()
         SetupRoot()
-        openssl("req -new -newkey rsa:1024 -nodes -keyout mid.key -out mid.csr -subj ""/C=JP/O=Middle/CN=Middle CA""")
-        Dim modulus As String = openssl("req -in mid.csr -noout -modulus").Trim().Replace("Modulus=", "")
+        Openssl(dir, "req -new -newkey rsa:1024 -nodes -keyout mid.key -out mid.csr -subj ""/C=JP/O=Middle/CN=Middle CA""")
+        Dim modulus As String = Openssl(dir, "req -in mid.csr -noout -modulus").Trim().Replace("Modulus=", "")
 
         Dim form03 As New torderex.CreateCertMiddle03
         form03.RGdata = rg
@@ -125,11 +110,11 @@ Public Class MiddleUserTests
             "subjectKeyIdentifier=hash" & vbLf & "certificatePolicies=@pol" & vbLf &
             "crlDistributionPoints=URI:http://example.jp/root.crl" & vbLf & "authorityInfoAccess=caIssuers;URI:http://example.jp/root.cer" & vbLf &
             "[pol]" & vbLf & "policyIdentifier=1.2.392.100.1" & vbLf & "CPS.1=http://example.jp/cps" & vbLf)
-        openssl("req -x509 -newkey rsa:2048 -nodes -keyout root.key -out root.cer -days 365 -set_serial 0x2A -sha256 -config ca.cnf " &
+        Openssl(dir, "req -x509 -newkey rsa:2048 -nodes -keyout root.key -out root.cer -days 365 -set_serial 0x2A -sha256 -config ca.cnf " &
                 "-subj ""/C=JP/ST=Tokyo/L=Chiyoda/O=Import Org/OU=CA Unit/CN=Import Root""")
         ' Mono reads only the PKCS#12 encryption of OpenSSL 1.x (3DES), not the AES default of
         ' OpenSSL 3.
-        openssl("pkcs12 -export -in root.cer -inkey root.key -out root.p12 -passout pass:secret123 " &
+        Openssl(dir, "pkcs12 -export -in root.cer -inkey root.key -out root.p12 -passout pass:secret123 " &
                 "-keypbe PBE-SHA1-3DES -certpbe PBE-SHA1-3DES -macalg sha1")
 
         Dim form01 As New torderex.ImportCertMiddle01

@@ -24,10 +24,10 @@ Public Class RevokeCrlTests
         Directory.Delete(dir, True)
     End Sub
 
-    ' 初期化して、ルート認証局 1 と個人証明書 101 を発行する
+    ' 初期化して、ルート認証局 1 と個人証明書 50001 (先頭バイト C3) を発行する
     Private Sub SetupRootAndUser()
         Call InitialSetup(bin)
-        For Each serial As Long In {1L, 101L}
+        For Each serial As Long In {1L, 50001L}
             Dim issue As New torderex.pelrelixCertIssue
             issue.PelrelixExecDirectory = bin
             issue.SerialNumber = serial
@@ -51,7 +51,7 @@ Public Class RevokeCrlTests
         Dim revocate As New torderex.pelrelixCertRevocate
         revocate.PelrelixExecDirectory = bin
         revocate.SerialNumber = serial
-        revocate.ReasonCode = 1
+        revocate.ReasonCode = 8
         revocate.RevocateDate = DateTime.Now.AddSeconds(-5)
         Return revocate.sendCommand()
     End Function
@@ -59,14 +59,14 @@ Public Class RevokeCrlTests
     <Fact>
     Public Sub EngineRevokesACertificateOnlyOnce()
         SetupRootAndUser()
-        Assert.Equal(0, Revoke(101))
-        Assert.NotEqual(0, Revoke(101))
+        Assert.Equal(0, Revoke(50001))
+        Assert.NotEqual(0, Revoke(50001))
     End Sub
 
     <Fact>
     Public Sub CrlExecuteStepWritesAndRecordsTheList()
         SetupRootAndUser()
-        Assert.Equal(0, Revoke(101))
+        Assert.Equal(0, Revoke(50001))
         Dim rg As New torderex.RegistData(dir + "/", "Registry")
         Dim form03 As New torderex.CreateX509crl03
         form03.RGdata = rg
@@ -84,6 +84,14 @@ Public Class RevokeCrlTests
         Assert.Equal("CR", rg.GetCertType(5001))
         Assert.Equal(New Long() {5001}, rg.GetCRLlist(1))
         Assert.Equal(form03.NextUpdate, DateTime.Parse(rg.GetString(5001, "rn")))
+        ' 失効した証明書を理由 (privilegeWithdrawn は CRL では 9) と共に載せ、openssl はそれを拒む
+        Dim crl As String = Openssl(dir, "crl -inform DER -in certificate/5001/5001.crl -noout -text")
+        Assert.Contains("Serial Number: C351", crl)
+        Assert.Contains("Privilege Withdrawn", crl)
+        Openssl(dir, "x509 -inform DER -in 1.cer -out 1.pem")
+        Openssl(dir, "x509 -inform DER -in 50001.cer -out 50001.pem")
+        Openssl(dir, "crl -inform DER -in certificate/5001/5001.crl -out 5001.pem")
+        Assert.Contains("certificate revoked", Openssl(dir, "verify -crl_check -CAfile 1.pem -CRLfile 5001.pem 50001.pem", 2))
     End Sub
 
     <Fact>
@@ -104,6 +112,8 @@ Public Class RevokeCrlTests
         Dim form As New torderex.DispLog
         form.LogFilename = log.LogDirectory + log.LogName
         form.Show()
+        ' 時刻は 24 時間制で書かれる
+        Assert.Contains(DateTime.Now.ToString("yyyy/MM/dd HH:"), form.TextBoxLog.Text)
         Assert.Contains("証明書を失効しました。", form.TextBoxLog.Text)
         form.Close()
     End Sub

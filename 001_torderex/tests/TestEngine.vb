@@ -36,4 +36,22 @@ Friend Module TestEngine
         Assert.Equal(0, init.sendCommand())
     End Sub
 
+    ''' <summary>
+    ''' Runs openssl in dir and checks its exit code; returns what it printed, its errors last.
+    ''' </summary>
+    Friend Function Openssl(ByVal dir As String, ByVal args As String, Optional ByVal exitCode As Integer = 0) As String
+        Dim psi As New ProcessStartInfo("openssl", args)
+        psi.WorkingDirectory = dir
+        psi.UseShellExecute = False
+        psi.RedirectStandardOutput = True
+        psi.RedirectStandardError = True
+        Using p As Process = Process.Start(psi)
+            Dim output As String = p.StandardOutput.ReadToEnd()
+            Dim errors As String = p.StandardError.ReadToEnd()
+            p.WaitForExit()
+            Assert.Equal(exitCode, p.ExitCode)
+            Return output + errors
+        End Using
+    End Function
+
 End Module

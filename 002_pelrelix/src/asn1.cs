@@ -88,8 +88,9 @@ internal partial class asn1 : IDisposable
 
     /// <summary>
     /// Stores VL as big-endian two's-complement content with leading zero bytes dropped. 300
-    /// becomes 01 2C, and 0 keeps a single 00 byte. A negative value has a nonzero top byte, so all
-    /// eight bytes are kept; -1 becomes eight FF bytes.
+    /// becomes 01 2C, and 0 keeps a single 00 byte. A positive value whose first kept byte is 0x80
+    /// or more keeps one 00 before it, so 201 becomes 00 C9. A negative value has a nonzero top
+    /// byte, so all eight bytes are kept; -1 becomes eight FF bytes.
     /// </summary>
     [return: MarshalAs(UnmanagedType.U1)]
     public bool setInteger(long VL)
@@ -109,6 +110,7 @@ internal partial class asn1 : IDisposable
                     break;
                 }
             }
+            if (VL > 0 && bytes[index] >= 0x80) index++;
             this.tag = 2;
             this.length = index + 1;
             this.value = new byte[(int)this.length];
@@ -133,6 +135,7 @@ internal partial class asn1 : IDisposable
                     break;
                 }
             }
+            if (VL > 0 && bytes[num4] >= 0x80) num4--;
             this.tag = 2;
             this.length = 8 - num4;
             this.value = new byte[(int)this.length];

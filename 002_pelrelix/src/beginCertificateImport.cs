@@ -418,6 +418,7 @@ internal class beginCertificateImport : IDisposable
             }
         }
         fds.stackElementArray("SB", cer.SubjectName.RawData);
+        fds.stackElementArray("CE", cer.RawData);
 
         // subjectKeyIdentifier as written in the certificate, else the SHA-1 of the public key.
         X509Extension extension = cer.Extensions["2.5.29.14"];

@@ -352,7 +352,9 @@ internal class beginX509crlALL : IDisposable
 		}
 		// Serial bytes are big-endian, one byte per two hex digits rounded up: 0x1234 has 4 digits
 		// and gives {0x12, 0x34}; 0x123 has 3 digits, (3+1)/2 = 2 bytes, and gives {0x01, 0x23}.
+		// A first byte of 0x80 or more gets one 0x00 before it, so 0xC351 gives {0x00, 0xC3, 0x51}.
 		int length = (serialNumber.ToString("x").Length + 1) / 2;
+		if ((serialNumber >> (length * 8 - 1)) != 0) length++;
 		byte[] serialBytes = new byte[length];
 		for (int i = length - 1; i >= 0; i = i + -1)
 		{

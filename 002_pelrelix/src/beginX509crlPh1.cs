@@ -906,8 +906,7 @@ class beginX509crlPh1 : IDisposable
     private int tagNextUpdate()
     {
         // Same rules as thisUpdate, but nextUpdate must come after thisUpdate and is not compared
-        // with the authority's period. It writes the same fds keys, ru and rt, so fds holds
-        // thisUpdate's entries followed by these.
+        // with the authority's period. fds gets rm and rn, the keys the listing reads.
         int errLocal = 0;
         int countElement = 0;
         // nextUpdateタグの記述が正しいか確認する
@@ -920,19 +919,19 @@ class beginX509crlPh1 : IDisposable
         {
             valueNextUpdateTimeDiff = -9;
             imCrl.stackElementString("nextUpdate", "JST");
-            fds.stackElementString("ru", "JST");
+            fds.stackElementString("rm", "JST");
         }
         else if (string.Equals(xds.getAttribute(), "timezone") && string.Equals(xds.getAttrValue(), "GMT"))
         {
             valueNextUpdateTimeDiff = 0;
             imCrl.stackElementString("nextUpdate", "GMT");
-            fds.stackElementString("ru", "GMT");
+            fds.stackElementString("rm", "GMT");
         }
         else if (string.Equals(xds.getAttribute(), "timezone") && string.Equals(xds.getAttrValue(), "UTC"))
         {
             valueNextUpdateTimeDiff = 0;
             imCrl.stackElementString("nextUpdate", "UTC");
-            fds.stackElementString("ru", "UTC");
+            fds.stackElementString("rm", "UTC");
         }
         else
         {
@@ -973,7 +972,7 @@ class beginX509crlPh1 : IDisposable
                     // afterwards.
                     valueNextUpdate = dtchek.ToBinary();
                     imCrl.stackElementString("nextUpdate", xds.getElement());
-                    fds.stackElementString("rt", xds.getElement());             // Vヘッダファイル用
+                    fds.stackElementString("rn", xds.getElement());             // Vヘッダファイル用
                 }
                 catch (Exception e)
                 {

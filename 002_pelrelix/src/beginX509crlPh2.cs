@@ -978,12 +978,13 @@ class beginX509crlPh2 : IDisposable
 
                             // A reason code of 0 adds no entry extension. Any other value adds the
                             // reason code extension: SEQUENCE { OID, OCTET STRING(ENUMERATED) },
-                            // wrapped in a one-element SEQUENCE.
+                            // wrapped in a one-element SEQUENCE. The stored 7 to 9 (removeFromCRL,
+                            // privilegeWithdrawn, aaCompromise) are 8 to 10 in a CRL.
                             kk = (int)fds.getInt64(snlist[i], "rc");
                             if (kk != 0)
                             {
                                 var mry3 = new asn1();
-                                mry3.setEnumerated(kk);
+                                mry3.setEnumerated(kk >= 7 ? kk + 1 : kk);
 
                                 var mry4 = new asn1();
                                 mry4.setOctetString(mry3.getByte());
@@ -1643,7 +1644,9 @@ class beginX509crlPh2 : IDisposable
             t = wq;
         }
         
+        // A first byte of 0x80 or more gets one 0x00 before it, as in a positive INTEGER.
         j = (t.ToString("x").Length+1)/2;
+        if ((t >> (j * 8 - 1)) != 0) j++;
 
         tmp = new byte[j];
 
@@ -1870,12 +1873,14 @@ class beginX509crlPh2 : IDisposable
 
 
     /// <summary>
-    /// Takes the output name as given and always succeeds. It is not checked here.
+    /// Takes the output name as given and always succeeds. It is not checked here, and is kept
+    /// under "Of" for the listing.
     /// </summary>
     [return: MarshalAs(UnmanagedType.U1)]
     bool getOutput()
     {
         fileName = imOut.getString();
+        fds.stackElementString("Of", fileName);
         return true;
     }
 

@@ -90,9 +90,10 @@ public class ImportTests : IDisposable
 
     /// <summary>
     /// Issues a certificate (a root when issuer is 0) with a new key, written as file.cer and
-    /// file.key, starting now (GMT).
+    /// file.key, starting now (GMT); as file.p12 (password 1234) with the certificate of withCert
+    /// when that is not 0.
     /// </summary>
-    int Issue(string exe, long serial, long issuer, string file)
+    int Issue(string exe, long serial, long issuer, string file, long withCert = 0)
     {
         return Run(exe, "<beginCertificate action=\"issue\"><certificate><version>v3</version><serialNumber>" + serial + "</serialNumber>" +
             "<signatureAlgorithm>SHA-256</signatureAlgorithm><issuer>" + (issuer == 0 ? "mySelf" : issuer.ToString()) + "</issuer>" +
@@ -103,9 +104,11 @@ public class ImportTests : IDisposable
             "<authorityKeyIdentifier><issuerKeyHash method=\"SHA-1\" /></authorityKeyIdentifier>" +
             "<basicConstraints critical=\"critical\"><cA>" + (issuer == 0 ? "CA" : "endEntity") + "</cA></basicConstraints>" +
             (issuer == 0 ? "<keyUsage>keyCertSign,cRLSign</keyUsage>" : "") + "</extensions></certificate>" +
+            (withCert == 0 ? "" : "<withCertificate><serialNumber>" + withCert + "</serialNumber></withCertificate>") +
             "<subjectPrivatekey key=\"create\"><cryptographicProviderNames ProviderType=\"PROV_RSA_AES\">" +
             "Microsoft Enhanced RSA and AES Cryptographic Provider</cryptographicProviderNames><keySize>2048</keySize></subjectPrivatekey>" +
-            "<output><filename extend=\"cer\">" + Path.Combine(dir, file) + "</filename></output></beginCertificate>");
+            "<output><filename extend=\"" + (withCert == 0 ? "cer" : "p12") + "\">" + Path.Combine(dir, file) + "</filename>" +
+            (withCert == 0 ? "" : "<password>1234</password>") + "</output></beginCertificate>");
     }
 
     [Fact]
@@ -118,8 +121,11 @@ public class ImportTests : IDisposable
 
         string exe = Engine("second");
         Assert.Equal(0, Run(exe, Import(Path.Combine(dir, "root"), "p12", "secret")));
-        Assert.Equal(0, Issue(exe, 11, 10, "user"));
-        Assert.Equal(0, Openssl("verify -CAfile root.crt user.cer"));
+        Assert.Equal(0, Issue(exe, 11, 10, "user", withCert: 10));
+        // The user's certificate verifies against the authority's certificate that the .p12 holds.
+        Assert.Equal(0, Openssl("pkcs12 -in user.p12 -passin pass:1234 -nokeys -clcerts -out user.crt"));
+        Assert.Equal(0, Openssl("pkcs12 -in user.p12 -passin pass:1234 -nokeys -cacerts -out chain.crt"));
+        Assert.Equal(0, Openssl("verify -CAfile chain.crt user.crt"));
     }
 
     [Fact]

@@ -144,17 +144,6 @@ public class IssueTests : IDisposable
     }
 
     [Fact]
-    public void PersonalP12OpensWithItsPassword()
-    {
-        Assert.Equal(0, Issue(1, 0, "Test Root CA", true));
-        Assert.Equal(0, Issue(3, 1, "Taro", false, "p12", "pass123"));
-
-        X509Certificate2 user = new X509Certificate2(Path.Combine(dir, "3.p12"), "pass123");
-        Assert.True(user.HasPrivateKey);
-        Assert.True(SignedBy(user.RawData, Cer(1)));
-    }
-
-    [Fact]
     public void PersonalP12CarriesTheWithCertificateChain()
     {
         Assert.Equal(0, Issue(1, 0, "Test Root CA", true));
@@ -182,18 +171,54 @@ public class IssueTests : IDisposable
         Assert.True(SignedBy(Cer(4), Cer(1)));
     }
 
+    /// <summary>
+    /// The request of pelrelixX509crl.sendCommand: CRL 100 of the root 1, written as root.crl.
+    /// </summary>
+    int Crl(DateTime thisUpdate, DateTime nextUpdate)
+    {
+        return Run("crl.xml",
+            "<beginX509crl action=\"issue\"><list><version>v2</version><signatureAlgorithm>SHA-256</signatureAlgorithm>" +
+            "<issuer>1</issuer><thisUpdate timezone=\"JST\">" + thisUpdate + "</thisUpdate>" +
+            "<nextUpdate timezone=\"JST\">" + nextUpdate + "</nextUpdate><subject />" +
+            "<extensions><authorityKeyIdentifier /><cRLNumber>100</cRLNumber></extensions></list>" +
+            "<output><filename>" + Path.Combine(dir, "root.crl") + "</filename></output></beginX509crl>");
+    }
+
+    /// <summary>
+    /// The listing's CSV (a header, the column names, one row) of one record of the type.
+    /// </summary>
+    string[] List(string type, long serial)
+    {
+        Assert.Equal(0, Run("list.xml",
+            "<beginCertificate action=\"list\"><certificate type=\"" + type + "\"><serialNumber>" + serial + "</serialNumber></certificate>" +
+            "<output><filename extend=\"csv\">" + Path.Combine(dir, "list") + "</filename></output></beginCertificate>"));
+        return File.ReadAllLines(Path.Combine(dir, "list.csv"));
+    }
+
     [Fact]
     public void CrlOfTheRootIsSignedByIt()
     {
         Assert.Equal(0, Issue(1, 0, "Test Root CA", true));
-        Assert.Equal(0, Run("crl.xml",
-            "<beginX509crl action=\"issue\"><list><version>v2</version><signatureAlgorithm>SHA-256</signatureAlgorithm>" +
-            "<issuer>1</issuer><thisUpdate timezone=\"JST\">" + DateTime.Now + "</thisUpdate>" +
-            "<nextUpdate timezone=\"JST\">" + DateTime.Now.AddDays(30) + "</nextUpdate><subject />" +
-            "<extensions><authorityKeyIdentifier /><cRLNumber>100</cRLNumber></extensions></list>" +
-            "<output><filename>" + Path.Combine(dir, "root.crl") + "</filename></output></beginX509crl>"));
+        Assert.Equal(0, Crl(DateTime.Now, DateTime.Now.AddDays(30)));
 
         Assert.True(SignedBy(File.ReadAllBytes(Path.Combine(dir, "root.crl")), Cer(1)));
+    }
+
+    [Fact]
+    public void ListingWritesTheRowsOfACertificateAndACrl()
+    {
+        DateTime thisUpdate = DateTime.Now, nextUpdate = thisUpdate.AddDays(30);
+        Assert.Equal(0, Issue(1, 0, "Test Root CA", true));
+        Assert.Equal(0, Crl(thisUpdate, nextUpdate));
+
+        string[] cert = List("CA", 1);
+        Assert.Equal("selected for certificate", cert[0]);
+        Assert.StartsWith("v3,1,SHA-256,mySelf,", cert[2]);
+        Assert.Contains(",Test Root CA,", cert[2]);
+        Assert.Contains("," + Path.Combine(dir, "1.cer") + ",", cert[2]);
+        Assert.Equal(new[] { "selected for certificate revocate list",
+            "version,signatureAlgorithm,issuer,thisUpdate,timezone,nextUpdate,timezone,cRLNumber,filename, ",
+            "v2,SHA-256,1," + thisUpdate + ",JST," + nextUpdate + ",JST,100," + Path.Combine(dir, "root.crl") + " " }, List("CRL", 100));
     }
 
     [Fact]

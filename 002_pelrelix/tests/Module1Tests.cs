@@ -72,21 +72,4 @@ public class Module1Tests : IDisposable
         Assert.Equal(exitCode(3000), rc);
         Assert.Contains("[3000]", output);
     }
-
-    [Fact]
-    public void ListingWritesCsvOfTheStore()
-    {
-        Assert.Equal(0, setup());
-        string output;
-        string list = Path.Combine(dir, "calist");
-        int rc = run("pelrelix_List.xml",
-            "<beginCertificate action=\"list\">\n" +
-            "  <certificate type=\"CA\" />\n" +
-            "  <output>\n" +
-            "    <filename extend=\"csv\">" + list + "</filename>\n" +
-            "  </output>\n" +
-            "</beginCertificate>\n", out output);
-        Assert.Equal(0, rc);
-        Assert.Equal(new[] { "sirial number list of CA" }, File.ReadAllLines(list + ".csv"));
-    }
 }
