@@ -275,7 +275,8 @@ internal partial class asn1 : IDisposable
     }
 
     /// <summary>
-    /// Same trimming as setInteger(long), under tag 10.
+    /// Drops leading zero bytes as setInteger(long) does, under tag 10, but keeps no 00 before a
+    /// first byte of 0x80 or more; the reason codes written here stay below that.
     /// </summary>
     [return: MarshalAs(UnmanagedType.U1)]
     public bool setEnumerated(long VL)
