@@ -49,4 +49,24 @@ static class EngineProcess
             return p.ExitCode;
         }
     }
+
+    /// <summary>
+    /// Runs openssl in the folder; returns its exit code and what it printed (its errors are
+    /// read and dropped).
+    /// </summary>
+    public static int Openssl(string folder, string args, out string output)
+    {
+        ProcessStartInfo psi = new ProcessStartInfo("openssl", args);
+        psi.WorkingDirectory = folder;
+        psi.UseShellExecute = false;
+        psi.RedirectStandardOutput = true;
+        psi.RedirectStandardError = true;
+        using (Process p = Process.Start(psi))
+        {
+            output = p.StandardOutput.ReadToEnd();
+            p.StandardError.ReadToEnd();
+            p.WaitForExit();
+            return p.ExitCode;
+        }
+    }
 }

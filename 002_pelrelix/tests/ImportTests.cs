@@ -1,5 +1,4 @@
 using System;
-using System.Diagnostics;
 using System.IO;
 
 /// <summary>
@@ -51,16 +50,8 @@ public class ImportTests : IDisposable
     /// </summary>
     int Openssl(string args)
     {
-        ProcessStartInfo psi = new ProcessStartInfo("openssl", args);
-        psi.WorkingDirectory = dir;
-        psi.UseShellExecute = false;
-        psi.RedirectStandardError = true;
-        using (Process p = Process.Start(psi))
-        {
-            p.StandardError.ReadToEnd();
-            p.WaitForExit();
-            return p.ExitCode;
-        }
+        string output;
+        return EngineProcess.Openssl(dir, args, out output);
     }
 
     const string Pbe = " -keypbe PBE-SHA1-3DES -certpbe PBE-SHA1-3DES -macalg sha1";

@@ -1,5 +1,4 @@
 using System;
-using System.Diagnostics;
 using System.IO;
 using System.Security.Cryptography;
 using System.Security.Cryptography.X509Certificates;
@@ -52,16 +51,9 @@ public class IssueTests : IDisposable
     /// </summary>
     string Openssl(string args)
     {
-        ProcessStartInfo psi = new ProcessStartInfo("openssl", args);
-        psi.WorkingDirectory = dir;
-        psi.UseShellExecute = false;
-        psi.RedirectStandardOutput = true;
-        using (Process p = Process.Start(psi))
-        {
-            string output = p.StandardOutput.ReadToEnd();
-            p.WaitForExit();
-            return output;
-        }
+        string output;
+        EngineProcess.Openssl(dir, args, out output);
+        return output;
     }
 
     /// <summary>
