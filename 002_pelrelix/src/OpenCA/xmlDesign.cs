@@ -6,13 +6,13 @@ namespace OpenCA
 {
   class xmlDesign : IDisposable
   {
-    static Boolean setup = false;
-    static int elementSize;
-    static int elementCurrent;
-    static string[] typeArray;
-    static string[] elementArray;
-    static string[] attributeArray;
-    static string[] attrValueArray;
+    Boolean setup = false;
+    int elementSize;
+    int elementCurrent;
+    string[] typeArray;
+    string[] elementArray;
+    string[] attributeArray;
+    string[] attrValueArray;
 
     public xmlDesign()
     {
@@ -78,7 +78,7 @@ namespace OpenCA
     [return: MarshalAs(UnmanagedType.U1)]
     public bool nextElement()
     {
-      if (elementCurrent < elementSize)
+      if (elementCurrent + 1 < elementSize)
       {
         elementCurrent++;
         return true;
