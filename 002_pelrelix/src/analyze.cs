@@ -64,6 +64,7 @@ internal class analyze : IDisposable{
             case 0x16: // IA5String
             case 0x1e: // BMPString
             case 0x17: // UTCTime
+            case 0x18: // GeneralizedTime
             case 0x30: // SEQUENCE
             case 0x31: // SET
             case 0x80: // [0]
@@ -105,7 +106,7 @@ internal class analyze : IDisposable{
                 }   
                 myType = binTemp[0];
                 mySize = workSize - 2;            
-                totalSize = (workSize - 2 + (2));
+                totalSize = (workSize + 2);
                 nextId = workSize;                
                 break;
             default:
