@@ -275,8 +275,8 @@ internal partial class asn1 : IDisposable
     }
 
     /// <summary>
-    /// Drops leading zero bytes as setInteger(long) does, under tag 10, but keeps no 00 before a
-    /// first byte of 0x80 or more; the reason codes written here stay below that.
+    /// Drops leading zero bytes and keeps one 00 before a first byte of 0x80 or more as
+    /// setInteger(long) does, under tag 10.
     /// </summary>
     [return: MarshalAs(UnmanagedType.U1)]
     public bool setEnumerated(long VL)
@@ -294,6 +294,7 @@ internal partial class asn1 : IDisposable
                     break;
                 }
             }
+            if (VL > 0 && bytes[index] >= 0x80) index++;
             this.tag = 10;
             this.length = index + 1;
             this.value = new byte[(int)this.length];
@@ -315,6 +316,7 @@ internal partial class asn1 : IDisposable
                     break;
                 }
             }
+            if (VL > 0 && bytes[num4] >= 0x80) num4--;
             this.tag = 10;
             this.length = 8 - num4;
             this.value = new byte[(int)this.length];
@@ -498,7 +500,7 @@ internal partial class asn1 : IDisposable
         int index;
         string str2;
         // Dates before 2050 use a two-digit year in 13 characters, such as 491231235959Z. From
-        // 2050 on, the 15-character four-digit-year form is written under the same tag.
+        // 2050 on, the 15-character four-digit-year form is written under the GeneralizedTime tag 0x18.
         DateTime time = new DateTime(0x802, 1, 1, 0, 0, 0);
         if (VL < time)
         {
@@ -522,7 +524,7 @@ internal partial class asn1 : IDisposable
                 this.value[index] = (byte)str[index];
             }
         }
-        this.tag = 0x17;
+        this.tag = (VL < time) ? ((byte) 0x17) : ((byte) 0x18);
         this.calcSize();
         return true;
     }

@@ -58,16 +58,17 @@ public class IssueTests : IDisposable
 
     /// <summary>
     /// The request of pelrelixCertIssue.sendCommand: a new 1024-bit key, or the csr file when csr is
-    /// set; output "cer", or "p12" with a password; withCertificate naming withCert when not 0.
+    /// set; output "cer", or "p12" with a password; withCertificate naming withCert when not 0;
+    /// valid for 10 years (a root) or 5, or until notAfter when given.
     /// </summary>
-    int Issue(long serial, long issuer, string cn, bool ca, string extend = "cer", string password = null, string csr = null, long withCert = 0)
+    int Issue(long serial, long issuer, string cn, bool ca, string extend = "cer", string password = null, string csr = null, long withCert = 0, DateTime? notAfter = null)
     {
         string x = "<?xml version=\"1.0\" encoding=\"UTF-8\"?>\n<beginCertificate action=\"issue\">\n  <certificate>\n" +
             "    <version>v3</version>\n    <serialNumber>" + serial + "</serialNumber>\n" +
             "    <signatureAlgorithm>SHA-256</signatureAlgorithm>\n" +
             "    <issuer>" + (issuer == 0 ? "mySelf" : issuer.ToString()) + "</issuer>\n" +
             "    <validity timezone=\"JST\">\n      <notBefore>" + DateTime.Now.AddDays(issuer == 0 ? -1 : 0) + "</notBefore>\n" +
-            "      <notAfter>" + DateTime.Now.AddYears(issuer == 0 ? 10 : 5) + "</notAfter>\n    </validity>\n" +
+            "      <notAfter>" + (notAfter ?? DateTime.Now.AddYears(issuer == 0 ? 10 : 5)) + "</notAfter>\n    </validity>\n" +
             "    <subject>\n      <countryName>JP</countryName>\n      <organizationName>Test Org</organizationName>\n" +
             "      <commonName>" + cn + "</commonName>\n    </subject>\n    <subjectPublickeyInfo />\n    <extensions>\n" +
             "      <subjectKeyIdentifier>\n        <subjectKeyHash method=\"SHA-1\" />\n      </subjectKeyIdentifier>\n" +
@@ -123,6 +124,14 @@ public class IssueTests : IDisposable
         Assert.True(((X509KeyUsageExtension)root.Extensions["2.5.29.15"]).KeyUsages.HasFlag(X509KeyUsageFlags.KeyCertSign));
         Assert.NotNull(root.Extensions["2.5.29.32"]);
         Assert.True(File.Exists(Path.Combine(dir, "1.key")));
+    }
+
+    [Fact]
+    public void ValidityFrom2050OnIsAGeneralizedTime()
+    {
+        Assert.Equal(0, Issue(1, 0, "Test Root CA", true, notAfter: new DateTime(2051, 6, 1, 9, 0, 0)));
+
+        Assert.Contains("notAfter=Jun  1 00:00:00 2051 GMT", Openssl("x509 -inform DER -in 1.cer -noout -dates"));
     }
 
     [Fact]
