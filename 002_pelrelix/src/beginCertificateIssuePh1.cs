@@ -229,7 +229,7 @@ internal partial class beginCertificateIssuePh1 : IDisposable
                 do
                 {
                     // The closing beginCertificate tag ends the scan. If input runs out before it,
-                    // closed stays false and the cross-section checks below are skipped.
+                    // closed stays false and 5005 is returned without the cross-section checks.
                     if (xds.getType() == "E" && xds.getElement() == "beginCertificate")
                     {
                         closed = true;
@@ -326,7 +326,12 @@ internal partial class beginCertificateIssuePh1 : IDisposable
                     }
                 } while (xds.nextElement());
                 if (!closed)
+                {
+                    if (x < 5005) x = 5005;
+                    Module1.errorMessage(5005, "タグの解析ができません。");
+                    Module1.errorMessage2("XMLに問題があります。");
                     return x;
+                }
                 if (countCertificate < 1 || countOutput < 1)
                 {
                     if (x < 1003) x = 1003;
