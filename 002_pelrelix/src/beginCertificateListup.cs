@@ -57,6 +57,11 @@ class beginCertificateListup : IDisposable
         }
         valueSirialNumberList = null;
     }
+    private static string csvField(string s)
+    {
+        if (s == null || s.IndexOfAny(new char[] { ',', '"', '\r', '\n' }) < 0) return s;
+        return "\"" + s.Replace("\"", "\"\"") + "\"";
+    }
     /// <summary>
     /// Returns 0 on success, otherwise the code from parsing or writing. The same code is kept in
     /// errCode.
@@ -608,31 +613,31 @@ class beginCertificateListup : IDisposable
                 } else {
                     fw.Write("mySelf"+",");
                 }
-                fw.Write(fds.getString(valueSirialNumberList[jx],"nb")+",");// notBefore list
-                fw.Write(fds.getString(valueSirialNumberList[jx],"na")+",");// notAfter list
-                fw.Write(fds.getString(valueSirialNumberList[jx], "nt")+",");//timezone list
-                fw.Write(fds.getString(valueSirialNumberList[jx],"C_")+",");// countryName list
-                fw.Write(fds.getString(valueSirialNumberList[jx],"S_")+",");// stateOrProvinceName list
-                fw.Write(fds.getString(valueSirialNumberList[jx],"L_")+",");// localityName list
-                fw.Write(fds.getString(valueSirialNumberList[jx],"O_")+",");// organizationName list
-                fw.Write(fds.getString(valueSirialNumberList[jx],"OU")+",");// organizationUnitName list
-                fw.Write(fds.getString(valueSirialNumberList[jx],"CN")+",");// commonName list
-                fw.Write(fds.getString(valueSirialNumberList[jx],"EM")+",");// eMail list
-                fw.Write(fds.getString(valueSirialNumberList[jx],"PO")+",");// postalCode list
-                fw.Write(fds.getString(valueSirialNumberList[jx],"ST")+",");// streetAddress list
-                fw.Write(fds.getString(valueSirialNumberList[jx],"JC")+",");// jcn
-                fw.Write(fds.getString(valueSirialNumberList[jx],"JS")+",");// jsn
-                fw.Write(fds.getString(valueSirialNumberList[jx],"JL")+",");// jln
-                fw.Write(fds.getString(valueSirialNumberList[jx],"JN")+",");// number
-                fw.Write(fds.getString(valueSirialNumberList[jx],"be")+",");// basicConstraints
+                fw.Write(csvField(fds.getString(valueSirialNumberList[jx],"nb"))+",");// notBefore list
+                fw.Write(csvField(fds.getString(valueSirialNumberList[jx],"na"))+",");// notAfter list
+                fw.Write(csvField(fds.getString(valueSirialNumberList[jx], "nt"))+",");//timezone list
+                fw.Write(csvField(fds.getString(valueSirialNumberList[jx],"C_"))+",");// countryName list
+                fw.Write(csvField(fds.getString(valueSirialNumberList[jx],"S_"))+",");// stateOrProvinceName list
+                fw.Write(csvField(fds.getString(valueSirialNumberList[jx],"L_"))+",");// localityName list
+                fw.Write(csvField(fds.getString(valueSirialNumberList[jx],"O_"))+",");// organizationName list
+                fw.Write(csvField(fds.getString(valueSirialNumberList[jx],"OU"))+",");// organizationUnitName list
+                fw.Write(csvField(fds.getString(valueSirialNumberList[jx],"CN"))+",");// commonName list
+                fw.Write(csvField(fds.getString(valueSirialNumberList[jx],"EM"))+",");// eMail list
+                fw.Write(csvField(fds.getString(valueSirialNumberList[jx],"PO"))+",");// postalCode list
+                fw.Write(csvField(fds.getString(valueSirialNumberList[jx],"ST"))+",");// streetAddress list
+                fw.Write(csvField(fds.getString(valueSirialNumberList[jx],"JC"))+",");// jcn
+                fw.Write(csvField(fds.getString(valueSirialNumberList[jx],"JS"))+",");// jsn
+                fw.Write(csvField(fds.getString(valueSirialNumberList[jx],"JL"))+",");// jln
+                fw.Write(csvField(fds.getString(valueSirialNumberList[jx],"JN"))+",");// number
+                fw.Write(csvField(fds.getString(valueSirialNumberList[jx],"be"))+",");// basicConstraints
                 teint=fds.getInt64(valueSirialNumberList[jx],"Ks");
                 fw.Write(teint+",");// keySize list
-                fw.Write(fds.getString(valueSirialNumberList[jx],"Pn")+",");// providerName list
-                fw.Write(fds.getString(valueSirialNumberList[jx],"rc")+",");// reasonCode
-                fw.Write(fds.getString(valueSirialNumberList[jx],"rd")+",");// revocateDate
-                fw.Write(fds.getString(valueSirialNumberList[jx],"rz")+",");// revocateTimezone
-                fw.Write(fds.getString(valueSirialNumberList[jx],"Of")+",");// outputFile list 
-                fw.WriteLine(fds.getString(valueSirialNumberList[jx],"cn"));// csr list
+                fw.Write(csvField(fds.getString(valueSirialNumberList[jx],"Pn"))+",");// providerName list
+                fw.Write(csvField(fds.getString(valueSirialNumberList[jx],"rc"))+",");// reasonCode
+                fw.Write(csvField(fds.getString(valueSirialNumberList[jx],"rd"))+",");// revocateDate
+                fw.Write(csvField(fds.getString(valueSirialNumberList[jx],"rz"))+",");// revocateTimezone
+                fw.Write(csvField(fds.getString(valueSirialNumberList[jx],"Of"))+",");// outputFile list 
+                fw.WriteLine(csvField(fds.getString(valueSirialNumberList[jx],"cn")));// csr list
             }
             fw.Close();
             fw = null;
@@ -743,43 +748,43 @@ class beginCertificateListup : IDisposable
                 fw.WriteLine("    </{0}>","validity");
                 fw.WriteLine("    <{0}>","subject");
                 fw.Write("      <{0}>","countryName");// countryName
-                fw.Write(fds.getString(valueSirialNumberList[jx],"C_"));
+                fw.Write(System.Security.SecurityElement.Escape(fds.getString(valueSirialNumberList[jx],"C_")));
                 fw.WriteLine("</{0}>","countryName");
                 fw.Write("      <{0}>","stateOrProvinceName");// stateOrProvinceName
-                fw.Write(fds.getString(valueSirialNumberList[jx],"S_"));
+                fw.Write(System.Security.SecurityElement.Escape(fds.getString(valueSirialNumberList[jx],"S_")));
                 fw.WriteLine("</{0}>","stateOrProvinceName");
                 fw.Write("      <{0}>","localityName");// localityName
-                fw.Write(fds.getString(valueSirialNumberList[jx],"L_"));
+                fw.Write(System.Security.SecurityElement.Escape(fds.getString(valueSirialNumberList[jx],"L_")));
                 fw.WriteLine("</{0}>","localityName");
                 fw.Write("      <{0}>","organizationName");// organizationName
-                fw.Write(fds.getString(valueSirialNumberList[jx],"O_"));
+                fw.Write(System.Security.SecurityElement.Escape(fds.getString(valueSirialNumberList[jx],"O_")));
                 fw.WriteLine("</{0}>","organizationName");
                 fw.Write("      <{0}>","organizationUnitName");// organizationUnitName
-                fw.Write(fds.getString(valueSirialNumberList[jx],"OU"));
+                fw.Write(System.Security.SecurityElement.Escape(fds.getString(valueSirialNumberList[jx],"OU")));
                 fw.WriteLine("</{0}>","organizationUnitName");
                 fw.Write("      <{0}>","commonName");//commonName
-                fw.Write(fds.getString(valueSirialNumberList[jx],"CN"));
+                fw.Write(System.Security.SecurityElement.Escape(fds.getString(valueSirialNumberList[jx],"CN")));
                 fw.WriteLine("</{0}>","commonName");
                 fw.Write("      <{0}>","eMail");// eMail
-                fw.Write(fds.getString(valueSirialNumberList[jx],"EM"));
+                fw.Write(System.Security.SecurityElement.Escape(fds.getString(valueSirialNumberList[jx],"EM")));
                 fw.WriteLine("</{0}>","eMail");
                 fw.Write("      <{0}>","postalCode");// postalCode
-                fw.Write(fds.getString(valueSirialNumberList[jx],"PO"));
+                fw.Write(System.Security.SecurityElement.Escape(fds.getString(valueSirialNumberList[jx],"PO")));
                 fw.WriteLine("</{0}>","postalCode");
                 fw.Write("      <{0}>","streetAddress");// streetAddress
-                fw.Write(fds.getString(valueSirialNumberList[jx],"ST"));
+                fw.Write(System.Security.SecurityElement.Escape(fds.getString(valueSirialNumberList[jx],"ST")));
                 fw.WriteLine("</{0}>","streetAddress");
                 fw.Write("      <{0}>", "jurisdictionOfIncorporationCountryName");// jurisdictionOfIncorporationCountryName
-                fw.Write(fds.getString(valueSirialNumberList[jx],"JC"));
+                fw.Write(System.Security.SecurityElement.Escape(fds.getString(valueSirialNumberList[jx],"JC")));
                 fw.WriteLine("</{0}>", "jurisdictionOfIncorporationCountryName");
                 fw.Write("      <{0}>", "jurisdictionOfIncorporationStateOrProvinceName");// jurisdictionOfIncorporationStateOrProvinceName
-                fw.Write(fds.getString(valueSirialNumberList[jx],"JS"));
+                fw.Write(System.Security.SecurityElement.Escape(fds.getString(valueSirialNumberList[jx],"JS")));
                 fw.WriteLine("</{0}>", "jurisdictionOfIncorporationStateOrProvinceName");
                 fw.Write("      <{0}>", "jurisdictionOfIncorporationLocalityName");// jurisdictionOfIncorporationLocalityName
-                fw.Write(fds.getString(valueSirialNumberList[jx],"JL"));
+                fw.Write(System.Security.SecurityElement.Escape(fds.getString(valueSirialNumberList[jx],"JL")));
                 fw.WriteLine("</{0}>", "jurisdictionOfIncorporationLocalityName");
                 fw.Write("      <{0}>", "jurisdictionOfIncorporationNumber");// jurisdictionOfIncorporationNumber
-                fw.Write(fds.getString(valueSirialNumberList[jx], "JN"));
+                fw.Write(System.Security.SecurityElement.Escape(fds.getString(valueSirialNumberList[jx], "JN")));
                 fw.WriteLine("</{0}>", "jurisdictionOfIncorporationNumber");
                 fw.WriteLine("    </{0}>","subject");
                 fw.WriteLine("    <{0}>","extensions");

@@ -217,6 +217,9 @@ public class IssueTests : IDisposable
         Assert.StartsWith("v3,1,SHA-256,mySelf,", cert[2]);
         Assert.Contains(",Test Root CA,", cert[2]);
         Assert.Contains("," + Path.Combine(dir, "1.cer") + ",", cert[2]);
+        // A field holding a comma is quoted, so the columns stay in line with the header.
+        Assert.Equal(0, Issue(2, 1, "Sales, Tokyo", false));
+        Assert.Contains(",Test Org,,\"Sales, Tokyo\",,", List("endEntity", 2)[2]);
         Assert.Equal(new[] { "selected for certificate revocate list",
             "version,signatureAlgorithm,issuer,thisUpdate,timezone,nextUpdate,timezone,cRLNumber,filename, ",
             "v2,SHA-256,1," + thisUpdate + ",JST," + nextUpdate + ",JST,100," + Path.Combine(dir, "root.crl") + " " }, List("CRL", 100));
