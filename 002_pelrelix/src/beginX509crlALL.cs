@@ -156,7 +156,7 @@ internal class beginX509crlALL : IDisposable
 			{
 				valueSignatureAlgorithm = 3;
 			}
-			else if (signatureName == "SHA-224")
+			else if (signatureName == "SHA-512")
 			{
 				valueSignatureAlgorithm = 4;
 			}

@@ -58,11 +58,11 @@ public class ImportTests : IDisposable
 
     /// <summary>
     /// A CA certificate and key made by openssl, packed into name.p12 (password 1234), with
-    /// name.cer (DER) beside it.
+    /// name.cer (DER) beside it, signed with the digest.
     /// </summary>
-    void OpensslCa(string name, int serial)
+    void OpensslCa(string name, int serial, string digest = "sha256")
     {
-        Assert.Equal(0, Openssl("req -x509 -newkey rsa:2048 -nodes -sha256 -days 3650 -subj /C=JP/O=Test/CN=" + name +
+        Assert.Equal(0, Openssl("req -x509 -newkey rsa:2048 -nodes -" + digest + " -days 3650 -subj /C=JP/O=Test/CN=" + name +
             " -set_serial " + serial + " -addext basicConstraints=critical,CA:TRUE -addext keyUsage=keyCertSign,cRLSign" +
             " -keyout " + name + ".pem -out " + name + ".crt"));
         Assert.Equal(0, Openssl("pkcs12 -export -in " + name + ".crt -inkey " + name + ".pem -out " + name + ".p12 -passout pass:1234" + Pbe));
@@ -136,5 +136,16 @@ public class ImportTests : IDisposable
         Assert.Equal(0, Run(exe, Import(Path.Combine(dir, "card"), "cer", null, true)));
         Assert.Equal(0, Issue(exe, 8, 7, "user"));
         Assert.Equal(0, Openssl("verify -CAfile card.crt user.cer"));
+    }
+
+    [Fact]
+    public void CrlsOfEveryAuthoritySignWithTheHashOfEach()
+    {
+        OpensslCa("ca", 5, "sha512");
+        string exe = Engine("store");
+        Assert.Equal(0, Run(exe, Import(Path.Combine(dir, "ca"), "p12", "1234")));
+
+        Assert.Equal(0, Run(exe, "<beginX509crl action=\"issueAll\"></beginX509crl>"));
+        Assert.Equal(0, Openssl("crl -inform DER -in CA_5_compromise.crl -CAfile ca.crt -noout"));
     }
 }
