@@ -2179,7 +2179,7 @@ class beginX509crlPh1 : IDisposable
                 if (xds.getType() == "E" && xds.getElement() == "extensions")
                 {
                     // 正常终了タグ
-                    if (countAuthorityKeyIdentifier < 1 && countCrlNumber < 1)
+                    if (countAuthorityKeyIdentifier < 1 || countCrlNumber < 1)
                     {
                         // 必須の子要素が足らない
                         if (errLocal < 51283) { errLocal = 51283; }
