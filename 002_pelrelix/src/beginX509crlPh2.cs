@@ -232,7 +232,11 @@ class beginX509crlPh2 : IDisposable
             do
             {
                 imCrl.nextIndex();
-            } while (imCrl.getItem() != "issuer");
+            } while (imCrl.getItem() != null && imCrl.getItem() != "issuer");
+        }
+        if (imCrl.getItem() == null)
+        {
+            goto isout;
         }
         
 
