@@ -144,6 +144,7 @@ class makeOriginal : IDisposable
                             catch (Exception er)
                             {
                                 funcReturnValue = false;
+                                break;
                             }
                         }
                         else if (itemValue == "bitString")
@@ -369,6 +370,7 @@ class makeOriginal : IDisposable
                         Module1.errorMessage(3701, itemValue + "タグの未使用ビット数に間違いがあります。");
                         Module1.errorMessage2(er.Message);
                         funcReturnValue = false;
+                        break;
                     }
 
                 }
