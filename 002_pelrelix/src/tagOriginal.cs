@@ -112,6 +112,13 @@ class tagOriginal : IDisposable
                         Module1.errorMessage2(XD.getElement() + "は無効です。");
                         Module1.errorMessage2(er2.Message);
                     }
+                    catch (Exception er3)
+                    {
+                        errorCode = System.Math.Max(errorCode, 3706);
+                        Module1.errorMessage(3706, tagName + "タグの子要素にはファイル名を指定してください。");
+                        Module1.errorMessage2(XD.getElement() + "は無効です。");
+                        Module1.errorMessage2(er3.Message);
+                    }
                     // A file element takes one value. A second one is reported as 1702 even though
                     // it has already been recorded.
                     i += 1;
