@@ -33,8 +33,7 @@ using System.IO;
 					if (xds.getType () == "V") {
 						try {
 							// Opening the reader proves the file exists. The value is queued only
-							// if the open succeeds, and only a missing directory or file becomes
-							// error 1276.
+							// if the open succeeds; a path that cannot be read becomes error 1276.
 							StreamReader sr = new StreamReader (xds.getElement ());
 							sr.Close ();
 							using (sr) {
@@ -48,6 +47,13 @@ using System.IO;
 							Module1.errorMessage2 (xds.getElement () + "は無効です。");
 							Module1.errorMessage2(e.Message);
 						} catch (FileNotFoundException e) {
+							if (rtn<1276) {
+								rtn = 1276;
+							}
+							Module1.errorMessage (1276, "csrタグの子要素にはファイル名を指定してください。");
+							Module1.errorMessage2 (xds.getElement () + "は無効です。");
+							Module1.errorMessage2(e.Message);
+						} catch (Exception e) when (e is IOException || e is UnauthorizedAccessException) {
 							if (rtn<1276) {
 								rtn = 1276;
 							}
