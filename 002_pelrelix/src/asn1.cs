@@ -355,10 +355,6 @@ internal partial class asn1 : IDisposable
             UTF8Encoding encoding = new UTF8Encoding();
             this.length = encoding.GetByteCount(VL);
             this.value = encoding.GetBytes(VL);
-            if (encoding is IDisposable)
-            {
-                ((IDisposable)encoding).Dispose();
-            }
             this.calcSize();
             flag = true;
         }
@@ -392,10 +388,6 @@ internal partial class asn1 : IDisposable
             ASCIIEncoding encoding = new ASCIIEncoding();
             this.length = encoding.GetByteCount(VL);
             this.value = encoding.GetBytes(VL);
-            if (encoding is IDisposable)
-            {
-                ((IDisposable)encoding).Dispose();
-            }
             this.calcSize();
             flag = true;
         }
@@ -428,10 +420,6 @@ internal partial class asn1 : IDisposable
             ASCIIEncoding encoding = new ASCIIEncoding();
             this.length = encoding.GetByteCount(VL);
             this.value = encoding.GetBytes(VL);
-            if (encoding is IDisposable)
-            {
-                ((IDisposable)encoding).Dispose();
-            }
             this.calcSize();
             flag = true;
         }
@@ -465,10 +453,6 @@ internal partial class asn1 : IDisposable
             UnicodeEncoding encoding = new UnicodeEncoding(true, true);
             this.length = encoding.GetByteCount(VL);
             this.value = encoding.GetBytes(VL);
-            if (encoding is IDisposable)
-            {
-                ((IDisposable)encoding).Dispose();
-            }
             this.calcSize();
             flag = true;
         }
@@ -501,7 +485,7 @@ internal partial class asn1 : IDisposable
         string str2;
         // Dates before 2050 use a two-digit year in 13 characters, such as 491231235959Z. From
         // 2050 on, the 15-character four-digit-year form is written under the GeneralizedTime tag 0x18.
-        DateTime time = new DateTime(0x802, 1, 1, 0, 0, 0);
+        DateTime time = new DateTime(2050, 1, 1, 0, 0, 0);
         if (VL < time)
         {
             this.length = 13L;

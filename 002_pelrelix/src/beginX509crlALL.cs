@@ -40,7 +40,7 @@ internal class beginX509crlALL : IDisposable
 		if (authorityList != null)
 		{
 			int index = 0;
-			while (index < (int)authorityList.Length)
+			while (index < authorityList.Length)
 			{
 				issuerNumber = authorityList[index];
 				string keyUsage = fds.getString(issuerNumber, "ku");
@@ -94,7 +94,7 @@ internal class beginX509crlALL : IDisposable
 					}
 					if (certRevoList != null)
 					{
-						((IDisposable)certRevoList).Dispose();
+						certRevoList.Dispose();
 					}
 				}
 				else
@@ -102,14 +102,14 @@ internal class beginX509crlALL : IDisposable
 					Module1.errorMessage(20114, "認証局の取得時にエラーが発生しました。");
 					errCode = 20114;
 				}
-				((IDisposable)issuerKey).Dispose();
+				issuerKey.Dispose();
 				if (issuerKey != null)
 				{
-					((IDisposable)issuerKey).Dispose();
+					issuerKey.Dispose();
 				}
 				if (issuerName != null)
 				{
-					((IDisposable)issuerName).Dispose();
+					issuerName.Dispose();
 				}
 				index = index + 1;
 			}
@@ -126,12 +126,12 @@ internal class beginX509crlALL : IDisposable
 		// Negative provider types are clamped to 0.
 		providerType = (providerType >= 0 ? providerType : 0);
 		string providerName = fds.getString(issuerNumber, "Pn");
-		if (providerName != null && (int)providerName.Length > 0)
+		if (providerName != null && providerName.Length > 0)
 		{
 			Ikey.setCspName(providerName, providerType);
 		}
 		string hsmType = fds.getString(issuerNumber, "Ht");
-		if (hsmType != null && (int)hsmType.Length > 0)
+		if (hsmType != null && hsmType.Length > 0)
 		{
 			Ikey.setHsmType(hsmType);
 		}
@@ -141,7 +141,7 @@ internal class beginX509crlALL : IDisposable
 			Ikey.setKeySize(keySize);
 		}
 		string signatureName = fds.getString(issuerNumber, "sg");
-		if (signatureName != null && (int)signatureName.Length > 0)
+		if (signatureName != null && signatureName.Length > 0)
 		{
 			Ikey.setSignatureAlgorithm(signatureName);
 			if (signatureName == "SHA-1")
@@ -205,7 +205,7 @@ internal class beginX509crlALL : IDisposable
 					hash = sha1.ComputeHash(tbsCertList.getByte());
 					if (sha1 != null)
 					{
-						((IDisposable)sha1).Dispose();
+						sha1.Dispose();
 					}
 					break;
 				}
@@ -215,7 +215,7 @@ internal class beginX509crlALL : IDisposable
 					hash = sha256.ComputeHash(tbsCertList.getByte());
 					if (sha256 != null)
 					{
-						((IDisposable)sha256).Dispose();
+						sha256.Dispose();
 					}
 					break;
 				}
@@ -225,7 +225,7 @@ internal class beginX509crlALL : IDisposable
 					hash = sha384.ComputeHash(tbsCertList.getByte());
 					if (sha384 != null)
 					{
-						((IDisposable)sha384).Dispose();
+						sha384.Dispose();
 					}
 					break;
 				}
@@ -242,7 +242,7 @@ internal class beginX509crlALL : IDisposable
 						hash = sha512.ComputeHash(tbsCertList.getByte());
 						if (sha512 != null)
 						{
-							((IDisposable)sha512).Dispose();
+							sha512.Dispose();
 						}
 					}
 					break;
@@ -264,11 +264,11 @@ internal class beginX509crlALL : IDisposable
 				fds.stackElementArray("CR", retChild.getByte());
 				if (signatureAlgorithm != null)
 				{
-					((IDisposable)signatureAlgorithm).Dispose();
+					signatureAlgorithm.Dispose();
 				}
 				if (signatureValue != null)
 				{
-					((IDisposable)signatureValue).Dispose();
+					signatureValue.Dispose();
 				}
 				flag = true;
 			}
@@ -286,7 +286,7 @@ internal class beginX509crlALL : IDisposable
 		}
 		if (tbsCertList != null)
 		{
-			((IDisposable)tbsCertList).Dispose();
+			tbsCertList.Dispose();
 		}
 		return flag;
 	}
@@ -323,7 +323,7 @@ internal class beginX509crlALL : IDisposable
 		nextUpdate.setUTCTime(dateTime1);
 		this.makeSubject(revokedCertificates);
 		byte[] array = fds.getArray(issuerNumber, "sk");
-		if (array != null && (int)array.Length > 0)
+		if (array != null && array.Length > 0)
 		{
 			keyIdentifier.setCS80(array);
 		}
@@ -331,7 +331,7 @@ internal class beginX509crlALL : IDisposable
 		{
 			if (keyIdentifier != null)
 			{
-				((IDisposable)keyIdentifier).Dispose();
+				keyIdentifier.Dispose();
 			}
 			keyIdentifier = null;
 		}
@@ -342,7 +342,7 @@ internal class beginX509crlALL : IDisposable
 		authorityCertIssuer.setCSA1(directoryName.getByte());
 		if (directoryName != null)
 		{
-			((IDisposable)directoryName).Dispose();
+			directoryName.Dispose();
 		}
 		long serialNumber = fds.getInt64(issuerNumber, "sm");
 		// A missing or non-positive stored serial falls back to the authority's own record number.
@@ -378,15 +378,15 @@ internal class beginX509crlALL : IDisposable
 		authorityKeyExtension.setSequence(authorityKeyOid, authorityKeyValue);
 		if (authorityKeySequence != null)
 		{
-			((IDisposable)authorityKeySequence).Dispose();
+			authorityKeySequence.Dispose();
 		}
 		if (authorityKeyValue != null)
 		{
-			((IDisposable)authorityKeyValue).Dispose();
+			authorityKeyValue.Dispose();
 		}
 		if (authorityKeyOid != null)
 		{
-			((IDisposable)authorityKeyOid).Dispose();
+			authorityKeyOid.Dispose();
 		}
 		asn1 crlNumber = new asn1();
 		asn1 crlNumberValue = new asn1();
@@ -400,75 +400,75 @@ internal class beginX509crlALL : IDisposable
 		crlNumberExtension.setSequence(crlNumberOid, crlNumberCritical, crlNumberValue);
 		if (crlNumberCritical != null)
 		{
-			((IDisposable)crlNumberCritical).Dispose();
+			crlNumberCritical.Dispose();
 		}
 		if (crlNumberOid != null)
 		{
-			((IDisposable)crlNumberOid).Dispose();
+			crlNumberOid.Dispose();
 		}
 		if (crlNumberValue != null)
 		{
-			((IDisposable)crlNumberValue).Dispose();
+			crlNumberValue.Dispose();
 		}
 		if (crlNumber != null)
 		{
-			((IDisposable)crlNumber).Dispose();
+			crlNumber.Dispose();
 		}
 		asn1 extensionSequence = new asn1();
 		extensionSequence.setSequence(authorityKeyExtension, crlNumberExtension);
 		crlExtensions.setCSA0(extensionSequence.getByte());
 		if (extensionSequence != null)
 		{
-			((IDisposable)extensionSequence).Dispose();
+			extensionSequence.Dispose();
 		}
 		retChild.setSequence(version, signatureAlgorithm, issuer, thisUpdate, nextUpdate, revokedCertificates, crlExtensions);
 		if (version != null)
 		{
-			((IDisposable)version).Dispose();
+			version.Dispose();
 		}
 		if (signatureAlgorithm != null)
 		{
-			((IDisposable)signatureAlgorithm).Dispose();
+			signatureAlgorithm.Dispose();
 		}
 		if (issuer != null)
 		{
-			((IDisposable)issuer).Dispose();
+			issuer.Dispose();
 		}
 		if (thisUpdate != null)
 		{
-			((IDisposable)thisUpdate).Dispose();
+			thisUpdate.Dispose();
 		}
 		if (nextUpdate != null)
 		{
-			((IDisposable)nextUpdate).Dispose();
+			nextUpdate.Dispose();
 		}
 		if (revokedCertificates != null)
 		{
-			((IDisposable)revokedCertificates).Dispose();
+			revokedCertificates.Dispose();
 		}
 		if (crlExtensions != null)
 		{
-			((IDisposable)crlExtensions).Dispose();
+			crlExtensions.Dispose();
 		}
 		if (authorityKeyExtension != null)
 		{
-			((IDisposable)authorityKeyExtension).Dispose();
+			authorityKeyExtension.Dispose();
 		}
 		if (keyIdentifier != null)
 		{
-			((IDisposable)keyIdentifier).Dispose();
+			keyIdentifier.Dispose();
 		}
 		if (authorityCertIssuer != null)
 		{
-			((IDisposable)authorityCertIssuer).Dispose();
+			authorityCertIssuer.Dispose();
 		}
 		if (authorityCertSerial != null)
 		{
-			((IDisposable)authorityCertSerial).Dispose();
+			authorityCertSerial.Dispose();
 		}
 		if (crlNumberExtension != null)
 		{
-			((IDisposable)crlNumberExtension).Dispose();
+			crlNumberExtension.Dispose();
 		}
 		return true;
 	}
@@ -510,11 +510,11 @@ internal class beginX509crlALL : IDisposable
 		retChild.setSequence(algorithmOid, parameters);
 		if (parameters != null)
 		{
-			((IDisposable)parameters).Dispose();
+			parameters.Dispose();
 		}
 		if (algorithmOid != null)
 		{
-			((IDisposable)algorithmOid).Dispose();
+			algorithmOid.Dispose();
 		}
 		return true;
 	}
@@ -527,13 +527,13 @@ internal class beginX509crlALL : IDisposable
 		long[] serialNumberList = fds.getSerialNumberList();
 		if (serialNumberList != null)
 		{
-			int length = (int)serialNumberList.Length;
+			int length = serialNumberList.Length;
 			if (length != 0)
 			{
 				// Sized for every serial, but only the first count slots are filled and read.
 				asn1[] entries = new asn1[length];
 				count = (long)0;
-				for (long i = (long)0; i < (int)serialNumberList.Length; i++)
+				for (long i = 0; i < serialNumberList.Length; i++)
 				{
 					// An exception for one certificate, such as an unparsable "na" date, drops
 					// only that certificate, and the loop goes on with the next serial.
@@ -575,31 +575,31 @@ internal class beginX509crlALL : IDisposable
 									entries[entryIndex].setSequence(userCertificate, revocationDate, entryExtensions);
 									if (entryExtensions != null)
 									{
-										((IDisposable)entryExtensions).Dispose();
+										entryExtensions.Dispose();
 									}
 									if (reasonExtension != null)
 									{
-										((IDisposable)reasonExtension).Dispose();
+										reasonExtension.Dispose();
 									}
 									if (reasonOid != null)
 									{
-										((IDisposable)reasonOid).Dispose();
+										reasonOid.Dispose();
 									}
 									if (reasonValue != null)
 									{
-										((IDisposable)reasonValue).Dispose();
+										reasonValue.Dispose();
 									}
 									if (reasonCode != null)
 									{
-										((IDisposable)reasonCode).Dispose();
+										reasonCode.Dispose();
 									}
 									if (revocationDate != null)
 									{
-										((IDisposable)revocationDate).Dispose();
+										revocationDate.Dispose();
 									}
 									if (userCertificate != null)
 									{
-										((IDisposable)userCertificate).Dispose();
+										userCertificate.Dispose();
 									}
 									count = count + (long)1;
 								}
@@ -673,11 +673,11 @@ internal class beginX509crlALL : IDisposable
 			fileStream.Close();
 			if (binaryWriter != null)
 			{
-				((IDisposable)binaryWriter).Dispose();
+				binaryWriter.Dispose();
 			}
 			if (fileStream != null)
 			{
-				((IDisposable)fileStream).Dispose();
+				fileStream.Dispose();
 			}
 			flag = true;
 		}

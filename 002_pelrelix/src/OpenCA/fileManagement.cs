@@ -247,9 +247,9 @@ namespace OpenCA
         cs.Close();
         string outActual = Convert.ToBase64String(ms.ToArray());
         fs.WriteLine(outActual.Replace('=', '&'));
-        if (sw != null) ((IDisposable)sw).Dispose();
-        if (cs != null) ((IDisposable)cs).Dispose();
-        if (ms != null) ((IDisposable)ms).Dispose();
+        if (sw != null) sw.Dispose();
+        if (cs != null) cs.Dispose();
+        if (ms != null) ms.Dispose();
       }
 
       //最終行に日時情報を暗号化して書き込む
@@ -871,9 +871,9 @@ namespace OpenCA
               sr.Close();
               cs.Close();
               ms.Close();
-              if (sr != null) ((IDisposable)sr).Dispose();
-              if (cs != null) ((IDisposable)cs).Dispose();
-              if (ms != null) ((IDisposable)ms).Dispose();
+              if (sr != null) sr.Dispose();
+              if (cs != null) cs.Dispose();
+              if (ms != null) ms.Dispose();
               br = null;
               spl = new char[1];
               spl[0] = ',';
