@@ -69,8 +69,8 @@ internal partial class asn1 : IDisposable
         this.length = 1L;
         this.value = new byte[1];
         // DER requires TRUE to be encoded as 0xFF and FALSE as 0x00.
-        byte num = VL ? ((byte) 0xff) : ((byte) 0);
-        this.value[0] = num;
+        byte octet = VL ? ((byte) 0xff) : ((byte) 0);
+        this.value[0] = octet;
         this.calcSize();
         return true;
     }
@@ -98,53 +98,53 @@ internal partial class asn1 : IDisposable
         byte[] bytes = BitConverter.GetBytes(VL);
         if (BitConverter.IsLittleEndian)
         {
-            int num2;
-            int index = 7;
+            int to;
+            int top = 7;
             // Scans down from the most significant byte. Stopping at index 0 keeps at least one
             // byte.
-            while (bytes[index] == 0)
+            while (bytes[top] == 0)
             {
-                index--;
-                if (index <= 0)
+                top--;
+                if (top <= 0)
                 {
                     break;
                 }
             }
-            if (VL > 0 && bytes[index] >= 0x80) index++;
+            if (VL > 0 && bytes[top] >= 0x80) top++;
             this.tag = 2;
-            this.length = index + 1;
+            this.length = top + 1;
             this.value = new byte[(int)this.length];
             // Copies in reverse so the most significant byte comes first.
-            for (num2 = 0; index >= 0; index--)
+            for (to = 0; top >= 0; top--)
             {
-                this.value[num2] = bytes[index];
-                num2++;
+                this.value[to] = bytes[top];
+                to++;
             }
         }
         else
         {
-            int num3;
-            int num4 = 0;
+            int to;
+            int top = 0;
             // On a big-endian machine the leading zeros are at the front. The scan stops at index
             // 7 so one byte always remains.
-            while (bytes[num4] == 0)
+            while (bytes[top] == 0)
             {
-                num4++;
-                if (num4 >= 7)
+                top++;
+                if (top >= 7)
                 {
                     break;
                 }
             }
-            if (VL > 0 && bytes[num4] >= 0x80) num4--;
+            if (VL > 0 && bytes[top] >= 0x80) top--;
             this.tag = 2;
-            this.length = 8 - num4;
+            this.length = 8 - top;
             this.value = new byte[(int)this.length];
-            num3 = 0;
-            while (num4 <= 7)
+            to = 0;
+            while (top <= 7)
             {
-                this.value[num3] = bytes[num4];
-                num3++;
-                num4++;
+                this.value[to] = bytes[top];
+                to++;
+                top++;
             }
         }
         this.calcSize();
@@ -212,52 +212,52 @@ internal partial class asn1 : IDisposable
     [return: MarshalAs(UnmanagedType.U1)]
     public bool setOID(string VL)
     {
-        int num2;
-        string[] strArray = VL.Split(new char[] { '.' });
-        byte[] buffer = new byte[VL.Length];
-        int num = (Convert.ToInt16(strArray[0]) * 40) + Convert.ToInt16(strArray[1]);
-        buffer[0] = (byte)num;
+        int i;
+        string[] arcs = VL.Split(new char[] { '.' });
+        byte[] encoded = new byte[VL.Length];
+        int first = (Convert.ToInt16(arcs[0]) * 40) + Convert.ToInt16(arcs[1]);
+        encoded[0] = (byte)first;
         int index = 2;
-        int num6 = 1;
-        if (index < strArray.Length)
+        int to = 1;
+        if (index < arcs.Length)
         {
-            int num4;
+            int left;
             do
             {
-                int num3 = 1;
-                int num7 = Convert.ToInt32(strArray[index]);
-                if (num7 >= 0x80)
+                int octets = 1;
+                int rest = Convert.ToInt32(arcs[index]);
+                if (rest >= 0x80)
                 {
                     do
                     {
-                        num7 /= 0x80;
-                        num3++;
+                        rest /= 0x80;
+                        octets++;
                     }
-                    while (num7 >= 0x80);
+                    while (rest >= 0x80);
                 }
-                int num5 = Convert.ToInt32(strArray[index]);
-                if (num3 > 1)
+                int arc = Convert.ToInt32(arcs[index]);
+                if (octets > 1)
                 {
-                    int num8 = (num3 * 7) - 7;
-                    for (num4 = num3 - 1; num4 > 0; num4--)
+                    int shift = (octets * 7) - 7;
+                    for (left = octets - 1; left > 0; left--)
                     {
-                        buffer[num6] = (byte)(((uint)(num5 >> num8)) | 0x80);
-                        num8 -= 7;
-                        num6++;
+                        encoded[to] = (byte)(((uint)(arc >> shift)) | 0x80);
+                        shift -= 7;
+                        to++;
                     }
                 }
-                buffer[num6] = (byte)(((byte)num5) & 0x7f);
-                num6++;
+                encoded[to] = (byte)(((byte)arc) & 0x7f);
+                to++;
                 index++;
             }
-            while (index < strArray.Length);
+            while (index < arcs.Length);
         }
         this.tag = 6;
-        this.length = num6;
+        this.length = to;
         this.value = new byte[(int)this.length];
-        for (num2 = 0; num2 < this.length; num2++)
+        for (i = 0; i < this.length; i++)
         {
-            this.value[num2] = buffer[num2];
+            this.value[i] = encoded[i];
         }
         this.calcSize();
         return true;
@@ -284,48 +284,48 @@ internal partial class asn1 : IDisposable
         byte[] bytes = BitConverter.GetBytes(VL);
         if (BitConverter.IsLittleEndian)
         {
-            int num2;
-            int index = 7;
-            while (bytes[index] == 0)
+            int to;
+            int top = 7;
+            while (bytes[top] == 0)
             {
-                index--;
-                if (index <= 0)
+                top--;
+                if (top <= 0)
                 {
                     break;
                 }
             }
-            if (VL > 0 && bytes[index] >= 0x80) index++;
+            if (VL > 0 && bytes[top] >= 0x80) top++;
             this.tag = 10;
-            this.length = index + 1;
+            this.length = top + 1;
             this.value = new byte[(int)this.length];
-            for (num2 = 0; index >= 0; index--)
+            for (to = 0; top >= 0; top--)
             {
-                this.value[num2] = bytes[index];
-                num2++;
+                this.value[to] = bytes[top];
+                to++;
             }
         }
         else
         {
-            int num3;
-            int num4 = 0;
-            while (bytes[num4] == 0)
+            int to;
+            int top = 0;
+            while (bytes[top] == 0)
             {
-                num4++;
-                if (num4 >= 7)
+                top++;
+                if (top >= 7)
                 {
                     break;
                 }
             }
-            if (VL > 0 && bytes[num4] >= 0x80) num4--;
+            if (VL > 0 && bytes[top] >= 0x80) top--;
             this.tag = 10;
-            this.length = 8 - num4;
+            this.length = 8 - top;
             this.value = new byte[(int)this.length];
-            num3 = 0;
-            while (num4 <= 7)
+            to = 0;
+            while (top <= 7)
             {
-                this.value[num3] = bytes[num4];
-                num3++;
-                num4++;
+                this.value[to] = bytes[top];
+                to++;
+                top++;
             }
         }
         this.calcSize();
@@ -348,7 +348,7 @@ internal partial class asn1 : IDisposable
     {
         // Returns false instead of throwing when encoding fails, for example when VL is null. tag
         // may already be 12 at that point.
-        bool flag;
+        bool ok;
         try
         {
             this.tag = 12;
@@ -356,13 +356,13 @@ internal partial class asn1 : IDisposable
             this.length = encoding.GetByteCount(VL);
             this.value = encoding.GetBytes(VL);
             this.calcSize();
-            flag = true;
+            ok = true;
         }
         catch (Exception)
         {
-            flag = false;
+            ok = false;
         }
-        return flag;
+        return ok;
     }
 
     [return: MarshalAs(UnmanagedType.U1)]
@@ -379,7 +379,7 @@ internal partial class asn1 : IDisposable
     [return: MarshalAs(UnmanagedType.U1)]
     public bool setPrintableString(string VL)
     {
-        bool flag;
+        bool ok;
         try
         {
             this.tag = 0x13;
@@ -389,13 +389,13 @@ internal partial class asn1 : IDisposable
             this.length = encoding.GetByteCount(VL);
             this.value = encoding.GetBytes(VL);
             this.calcSize();
-            flag = true;
+            ok = true;
         }
         catch (Exception)
         {
-            flag = false;
+            ok = false;
         }
-        return flag;
+        return ok;
     }
 
     [return: MarshalAs(UnmanagedType.U1)]
@@ -412,7 +412,7 @@ internal partial class asn1 : IDisposable
     [return: MarshalAs(UnmanagedType.U1)]
     public bool setIA5String(string VL)
     {
-        bool flag;
+        bool ok;
         try
         {
             this.tag = 0x16;
@@ -421,13 +421,13 @@ internal partial class asn1 : IDisposable
             this.length = encoding.GetByteCount(VL);
             this.value = encoding.GetBytes(VL);
             this.calcSize();
-            flag = true;
+            ok = true;
         }
         catch (Exception)
         {
-            flag = false;
+            ok = false;
         }
-        return flag;
+        return ok;
     }
 
     [return: MarshalAs(UnmanagedType.U1)]
@@ -444,7 +444,7 @@ internal partial class asn1 : IDisposable
     [return: MarshalAs(UnmanagedType.U1)]
     public bool setBMPString(string VL)
     {
-        bool flag;
+        bool ok;
         try
         {
             this.tag = 30;
@@ -454,13 +454,13 @@ internal partial class asn1 : IDisposable
             this.length = encoding.GetByteCount(VL);
             this.value = encoding.GetBytes(VL);
             this.calcSize();
-            flag = true;
+            ok = true;
         }
         catch (Exception)
         {
-            flag = false;
+            ok = false;
         }
-        return flag;
+        return ok;
     }
 
     [return: MarshalAs(UnmanagedType.U1)]
@@ -480,35 +480,35 @@ internal partial class asn1 : IDisposable
     [return: MarshalAs(UnmanagedType.U1)]
     public bool setUTCTime(DateTime VL)
     {
-        int num4;
+        int i;
         int index;
-        string str2;
+        string shortText;
         // Dates before 2050 use a two-digit year in 13 characters, such as 491231235959Z. From
         // 2050 on, the 15-character four-digit-year form is written under the GeneralizedTime tag 0x18.
-        DateTime time = new DateTime(2050, 1, 1, 0, 0, 0);
-        if (VL < time)
+        DateTime cutoff = new DateTime(2050, 1, 1, 0, 0, 0);
+        if (VL < cutoff)
         {
             this.length = 13L;
             this.value = new byte[13];
-            str2 = VL.ToString("yyMMddHHmmss'Z'");
-            for (num4 = 0; num4 < str2.Length; num4++)
+            shortText = VL.ToString("yyMMddHHmmss'Z'");
+            for (i = 0; i < shortText.Length; i++)
             {
                 // Each character is narrowed to one byte, so the formatted text must be plain
                 // ASCII digits and 'Z'.
-                this.value[num4] = (byte)str2[num4];
+                this.value[i] = (byte)shortText[i];
             }
         }
         else
         {
             this.length = 15L;
             this.value = new byte[15];
-            string str = VL.ToString("yyyyMMddHHmmss'Z'");
-            for (index = 0; index < str.Length; index++)
+            string longText = VL.ToString("yyyyMMddHHmmss'Z'");
+            for (index = 0; index < longText.Length; index++)
             {
-                this.value[index] = (byte)str[index];
+                this.value[index] = (byte)longText[index];
             }
         }
-        this.tag = (VL < time) ? ((byte) 0x17) : ((byte) 0x18);
+        this.tag = (VL < cutoff) ? ((byte) 0x17) : ((byte) 0x18);
         this.calcSize();
         return true;
     }
@@ -543,34 +543,34 @@ internal partial class asn1 : IDisposable
         this.value = new byte[(int)this.length];
         // Each size is read before that child's getByte call, so the copy uses the same figure
         // that went into the length.
-        int buffSize = VL1.buffSize;
-        Array.ConstrainedCopy(VL1.getByte(), 0, this.value, 0, buffSize);
-        // destinationIndex advances by each child's size, so the children sit back to back with no
+        int size1 = VL1.buffSize;
+        Array.ConstrainedCopy(VL1.getByte(), 0, this.value, 0, size1);
+        // to advances by each child's size, so the children sit back to back with no
         // gaps.
-        int destinationIndex = buffSize;
-        int num5 = VL2.buffSize;
-        Array.ConstrainedCopy(VL2.getByte(), 0, this.value, destinationIndex, num5);
-        destinationIndex = num5 + destinationIndex;
-        int num6 = VL3.buffSize;
-        Array.ConstrainedCopy(VL3.getByte(), 0, this.value, destinationIndex, num6);
-        destinationIndex = num6 + destinationIndex;
-        int num7 = VL4.buffSize;
-        Array.ConstrainedCopy(VL4.getByte(), 0, this.value, destinationIndex, num7);
-        destinationIndex = num7 + destinationIndex;
-        int num8 = VL5.buffSize;
-        Array.ConstrainedCopy(VL5.getByte(), 0, this.value, destinationIndex, num8);
-        destinationIndex = num8 + destinationIndex;
-        int num9 = VL6.buffSize;
-        Array.ConstrainedCopy(VL6.getByte(), 0, this.value, destinationIndex, num9);
-        destinationIndex = num9 + destinationIndex;
-        int num10 = VL7.buffSize;
-        Array.ConstrainedCopy(VL7.getByte(), 0, this.value, destinationIndex, num10);
-        destinationIndex = num10 + destinationIndex;
-        int num11 = VL8.buffSize;
-        Array.ConstrainedCopy(VL8.getByte(), 0, this.value, destinationIndex, num11);
-        destinationIndex = num11 + destinationIndex;
-        int num12 = VL9.buffSize;
-        Array.ConstrainedCopy(VL9.getByte(), 0, this.value, destinationIndex, num12);
+        int to = size1;
+        int size2 = VL2.buffSize;
+        Array.ConstrainedCopy(VL2.getByte(), 0, this.value, to, size2);
+        to = size2 + to;
+        int size3 = VL3.buffSize;
+        Array.ConstrainedCopy(VL3.getByte(), 0, this.value, to, size3);
+        to = size3 + to;
+        int size4 = VL4.buffSize;
+        Array.ConstrainedCopy(VL4.getByte(), 0, this.value, to, size4);
+        to = size4 + to;
+        int size5 = VL5.buffSize;
+        Array.ConstrainedCopy(VL5.getByte(), 0, this.value, to, size5);
+        to = size5 + to;
+        int size6 = VL6.buffSize;
+        Array.ConstrainedCopy(VL6.getByte(), 0, this.value, to, size6);
+        to = size6 + to;
+        int size7 = VL7.buffSize;
+        Array.ConstrainedCopy(VL7.getByte(), 0, this.value, to, size7);
+        to = size7 + to;
+        int size8 = VL8.buffSize;
+        Array.ConstrainedCopy(VL8.getByte(), 0, this.value, to, size8);
+        to = size8 + to;
+        int size9 = VL9.buffSize;
+        Array.ConstrainedCopy(VL9.getByte(), 0, this.value, to, size9);
         this.calcSize();
         return true;
     }
@@ -584,29 +584,29 @@ internal partial class asn1 : IDisposable
         this.tag = 0x30;
         this.length = (((((((VL1.buffSize + VL2.buffSize) + VL3.buffSize) + VL4.buffSize) + VL5.buffSize) + VL6.buffSize) + VL7.buffSize) + VL8.buffSize);
         this.value = new byte[(int)this.length];
-        int buffSize = VL1.buffSize;
-        Array.ConstrainedCopy(VL1.getByte(), 0, this.value, 0, buffSize);
-        int destinationIndex = buffSize;
-        int num5 = VL2.buffSize;
-        Array.ConstrainedCopy(VL2.getByte(), 0, this.value, destinationIndex, num5);
-        destinationIndex = num5 + destinationIndex;
-        int num6 = VL3.buffSize;
-        Array.ConstrainedCopy(VL3.getByte(), 0, this.value, destinationIndex, num6);
-        destinationIndex = num6 + destinationIndex;
-        int num7 = VL4.buffSize;
-        Array.ConstrainedCopy(VL4.getByte(), 0, this.value, destinationIndex, num7);
-        destinationIndex = num7 + destinationIndex;
-        int num8 = VL5.buffSize;
-        Array.ConstrainedCopy(VL5.getByte(), 0, this.value, destinationIndex, num8);
-        destinationIndex = num8 + destinationIndex;
-        int num9 = VL6.buffSize;
-        Array.ConstrainedCopy(VL6.getByte(), 0, this.value, destinationIndex, num9);
-        destinationIndex = num9 + destinationIndex;
-        int num10 = VL7.buffSize;
-        Array.ConstrainedCopy(VL7.getByte(), 0, this.value, destinationIndex, num10);
-        destinationIndex = num10 + destinationIndex;
-        int num11 = VL8.buffSize;
-        Array.ConstrainedCopy(VL8.getByte(), 0, this.value, destinationIndex, num11);
+        int size1 = VL1.buffSize;
+        Array.ConstrainedCopy(VL1.getByte(), 0, this.value, 0, size1);
+        int to = size1;
+        int size2 = VL2.buffSize;
+        Array.ConstrainedCopy(VL2.getByte(), 0, this.value, to, size2);
+        to = size2 + to;
+        int size3 = VL3.buffSize;
+        Array.ConstrainedCopy(VL3.getByte(), 0, this.value, to, size3);
+        to = size3 + to;
+        int size4 = VL4.buffSize;
+        Array.ConstrainedCopy(VL4.getByte(), 0, this.value, to, size4);
+        to = size4 + to;
+        int size5 = VL5.buffSize;
+        Array.ConstrainedCopy(VL5.getByte(), 0, this.value, to, size5);
+        to = size5 + to;
+        int size6 = VL6.buffSize;
+        Array.ConstrainedCopy(VL6.getByte(), 0, this.value, to, size6);
+        to = size6 + to;
+        int size7 = VL7.buffSize;
+        Array.ConstrainedCopy(VL7.getByte(), 0, this.value, to, size7);
+        to = size7 + to;
+        int size8 = VL8.buffSize;
+        Array.ConstrainedCopy(VL8.getByte(), 0, this.value, to, size8);
         this.calcSize();
         return true;
     }
@@ -620,26 +620,26 @@ internal partial class asn1 : IDisposable
         this.tag = 0x30;
         this.length = ((((((VL1.buffSize + VL2.buffSize) + VL3.buffSize) + VL4.buffSize) + VL5.buffSize) + VL6.buffSize) + VL7.buffSize);
         this.value = new byte[(int)this.length];
-        int buffSize = VL1.buffSize;
-        Array.ConstrainedCopy(VL1.getByte(), 0, this.value, 0, buffSize);
-        int destinationIndex = buffSize;
-        int num5 = VL2.buffSize;
-        Array.ConstrainedCopy(VL2.getByte(), 0, this.value, destinationIndex, num5);
-        destinationIndex = num5 + destinationIndex;
-        int num6 = VL3.buffSize;
-        Array.ConstrainedCopy(VL3.getByte(), 0, this.value, destinationIndex, num6);
-        destinationIndex = num6 + destinationIndex;
-        int num7 = VL4.buffSize;
-        Array.ConstrainedCopy(VL4.getByte(), 0, this.value, destinationIndex, num7);
-        destinationIndex = num7 + destinationIndex;
-        int num8 = VL5.buffSize;
-        Array.ConstrainedCopy(VL5.getByte(), 0, this.value, destinationIndex, num8);
-        destinationIndex = num8 + destinationIndex;
-        int num9 = VL6.buffSize;
-        Array.ConstrainedCopy(VL6.getByte(), 0, this.value, destinationIndex, num9);
-        destinationIndex = num9 + destinationIndex;
-        int num10 = VL7.buffSize;
-        Array.ConstrainedCopy(VL7.getByte(), 0, this.value, destinationIndex, num10);
+        int size1 = VL1.buffSize;
+        Array.ConstrainedCopy(VL1.getByte(), 0, this.value, 0, size1);
+        int to = size1;
+        int size2 = VL2.buffSize;
+        Array.ConstrainedCopy(VL2.getByte(), 0, this.value, to, size2);
+        to = size2 + to;
+        int size3 = VL3.buffSize;
+        Array.ConstrainedCopy(VL3.getByte(), 0, this.value, to, size3);
+        to = size3 + to;
+        int size4 = VL4.buffSize;
+        Array.ConstrainedCopy(VL4.getByte(), 0, this.value, to, size4);
+        to = size4 + to;
+        int size5 = VL5.buffSize;
+        Array.ConstrainedCopy(VL5.getByte(), 0, this.value, to, size5);
+        to = size5 + to;
+        int size6 = VL6.buffSize;
+        Array.ConstrainedCopy(VL6.getByte(), 0, this.value, to, size6);
+        to = size6 + to;
+        int size7 = VL7.buffSize;
+        Array.ConstrainedCopy(VL7.getByte(), 0, this.value, to, size7);
         this.calcSize();
         return true;
     }
@@ -653,23 +653,23 @@ internal partial class asn1 : IDisposable
         this.tag = 0x30;
         this.length = (((((VL1.buffSize + VL2.buffSize) + VL3.buffSize) + VL4.buffSize) + VL5.buffSize) + VL6.buffSize);
         this.value = new byte[(int)this.length];
-        int buffSize = VL1.buffSize;
-        Array.ConstrainedCopy(VL1.getByte(), 0, this.value, 0, buffSize);
-        int destinationIndex = buffSize;
-        int num5 = VL2.buffSize;
-        Array.ConstrainedCopy(VL2.getByte(), 0, this.value, destinationIndex, num5);
-        destinationIndex = num5 + destinationIndex;
-        int num6 = VL3.buffSize;
-        Array.ConstrainedCopy(VL3.getByte(), 0, this.value, destinationIndex, num6);
-        destinationIndex = num6 + destinationIndex;
-        int num7 = VL4.buffSize;
-        Array.ConstrainedCopy(VL4.getByte(), 0, this.value, destinationIndex, num7);
-        destinationIndex = num7 + destinationIndex;
-        int num8 = VL5.buffSize;
-        Array.ConstrainedCopy(VL5.getByte(), 0, this.value, destinationIndex, num8);
-        destinationIndex = num8 + destinationIndex;
-        int num9 = VL6.buffSize;
-        Array.ConstrainedCopy(VL6.getByte(), 0, this.value, destinationIndex, num9);
+        int size1 = VL1.buffSize;
+        Array.ConstrainedCopy(VL1.getByte(), 0, this.value, 0, size1);
+        int to = size1;
+        int size2 = VL2.buffSize;
+        Array.ConstrainedCopy(VL2.getByte(), 0, this.value, to, size2);
+        to = size2 + to;
+        int size3 = VL3.buffSize;
+        Array.ConstrainedCopy(VL3.getByte(), 0, this.value, to, size3);
+        to = size3 + to;
+        int size4 = VL4.buffSize;
+        Array.ConstrainedCopy(VL4.getByte(), 0, this.value, to, size4);
+        to = size4 + to;
+        int size5 = VL5.buffSize;
+        Array.ConstrainedCopy(VL5.getByte(), 0, this.value, to, size5);
+        to = size5 + to;
+        int size6 = VL6.buffSize;
+        Array.ConstrainedCopy(VL6.getByte(), 0, this.value, to, size6);
         this.calcSize();
         return true;
     }
@@ -683,20 +683,20 @@ internal partial class asn1 : IDisposable
         this.tag = 0x30;
         this.length = ((((VL1.buffSize + VL2.buffSize) + VL3.buffSize) + VL4.buffSize) + VL5.buffSize);
         this.value = new byte[(int)this.length];
-        int buffSize = VL1.buffSize;
-        Array.ConstrainedCopy(VL1.getByte(), 0, this.value, 0, buffSize);
-        int destinationIndex = buffSize;
-        int num5 = VL2.buffSize;
-        Array.ConstrainedCopy(VL2.getByte(), 0, this.value, destinationIndex, num5);
-        destinationIndex = num5 + destinationIndex;
-        int num6 = VL3.buffSize;
-        Array.ConstrainedCopy(VL3.getByte(), 0, this.value, destinationIndex, num6);
-        destinationIndex = num6 + destinationIndex;
-        int num7 = VL4.buffSize;
-        Array.ConstrainedCopy(VL4.getByte(), 0, this.value, destinationIndex, num7);
-        destinationIndex = num7 + destinationIndex;
-        int num8 = VL5.buffSize;
-        Array.ConstrainedCopy(VL5.getByte(), 0, this.value, destinationIndex, num8);
+        int size1 = VL1.buffSize;
+        Array.ConstrainedCopy(VL1.getByte(), 0, this.value, 0, size1);
+        int to = size1;
+        int size2 = VL2.buffSize;
+        Array.ConstrainedCopy(VL2.getByte(), 0, this.value, to, size2);
+        to = size2 + to;
+        int size3 = VL3.buffSize;
+        Array.ConstrainedCopy(VL3.getByte(), 0, this.value, to, size3);
+        to = size3 + to;
+        int size4 = VL4.buffSize;
+        Array.ConstrainedCopy(VL4.getByte(), 0, this.value, to, size4);
+        to = size4 + to;
+        int size5 = VL5.buffSize;
+        Array.ConstrainedCopy(VL5.getByte(), 0, this.value, to, size5);
         this.calcSize();
         return true;
     }
@@ -710,17 +710,17 @@ internal partial class asn1 : IDisposable
         this.tag = 0x30;
         this.length = (((VL1.buffSize + VL2.buffSize) + VL3.buffSize) + VL4.buffSize);
         this.value = new byte[(int)this.length];
-        int buffSize = VL1.buffSize;
-        Array.ConstrainedCopy(VL1.getByte(), 0, this.value, 0, buffSize);
-        int destinationIndex = buffSize;
-        int num5 = VL2.buffSize;
-        Array.ConstrainedCopy(VL2.getByte(), 0, this.value, destinationIndex, num5);
-        destinationIndex = num5 + destinationIndex;
-        int num6 = VL3.buffSize;
-        Array.ConstrainedCopy(VL3.getByte(), 0, this.value, destinationIndex, num6);
-        destinationIndex = num6 + destinationIndex;
-        int num7 = VL4.buffSize;
-        Array.ConstrainedCopy(VL4.getByte(), 0, this.value, destinationIndex, num7);
+        int size1 = VL1.buffSize;
+        Array.ConstrainedCopy(VL1.getByte(), 0, this.value, 0, size1);
+        int to = size1;
+        int size2 = VL2.buffSize;
+        Array.ConstrainedCopy(VL2.getByte(), 0, this.value, to, size2);
+        to = size2 + to;
+        int size3 = VL3.buffSize;
+        Array.ConstrainedCopy(VL3.getByte(), 0, this.value, to, size3);
+        to = size3 + to;
+        int size4 = VL4.buffSize;
+        Array.ConstrainedCopy(VL4.getByte(), 0, this.value, to, size4);
         this.calcSize();
         return true;
     }
@@ -734,14 +734,14 @@ internal partial class asn1 : IDisposable
         this.tag = 0x30;
         this.length = ((VL1.buffSize + VL2.buffSize) + VL3.buffSize);
         this.value = new byte[(int)this.length];
-        int buffSize = VL1.buffSize;
-        Array.ConstrainedCopy(VL1.getByte(), 0, this.value, 0, buffSize);
-        int destinationIndex = buffSize;
-        int num5 = VL2.buffSize;
-        Array.ConstrainedCopy(VL2.getByte(), 0, this.value, destinationIndex, num5);
-        destinationIndex = num5 + destinationIndex;
-        int num6 = VL3.buffSize;
-        Array.ConstrainedCopy(VL3.getByte(), 0, this.value, destinationIndex, num6);
+        int size1 = VL1.buffSize;
+        Array.ConstrainedCopy(VL1.getByte(), 0, this.value, 0, size1);
+        int to = size1;
+        int size2 = VL2.buffSize;
+        Array.ConstrainedCopy(VL2.getByte(), 0, this.value, to, size2);
+        to = size2 + to;
+        int size3 = VL3.buffSize;
+        Array.ConstrainedCopy(VL3.getByte(), 0, this.value, to, size3);
         this.calcSize();
         return true;
     }
@@ -755,10 +755,10 @@ internal partial class asn1 : IDisposable
         this.tag = 0x30;
         this.length = VL1.buffSize + VL2.buffSize;
         this.value = new byte[(int)this.length];
-        int buffSize = VL1.buffSize;
-        Array.ConstrainedCopy(VL1.getByte(), 0, this.value, 0, buffSize);
-        int num4 = VL2.buffSize;
-        Array.ConstrainedCopy(VL2.getByte(), 0, this.value, buffSize, num4);
+        int size1 = VL1.buffSize;
+        Array.ConstrainedCopy(VL1.getByte(), 0, this.value, 0, size1);
+        int size2 = VL2.buffSize;
+        Array.ConstrainedCopy(VL2.getByte(), 0, this.value, size1, size2);
         this.calcSize();
         return true;
     }
@@ -772,8 +772,8 @@ internal partial class asn1 : IDisposable
         this.tag = 0x30;
         this.length = VL1.buffSize;
         this.value = new byte[(int)this.length];
-        int buffSize = VL1.buffSize;
-        Array.ConstrainedCopy(VL1.getByte(), 0, this.value, 0, buffSize);
+        int size1 = VL1.buffSize;
+        Array.ConstrainedCopy(VL1.getByte(), 0, this.value, 0, size1);
         this.calcSize();
         return true;
     }
@@ -802,32 +802,32 @@ internal partial class asn1 : IDisposable
         this.tag = 0x31;
         this.length = ((((((((VL1.buffSize + VL2.buffSize) + VL3.buffSize) + VL4.buffSize) + VL5.buffSize) + VL6.buffSize) + VL7.buffSize) + VL8.buffSize) + VL9.buffSize);
         this.value = new byte[(int)this.length];
-        int buffSize = VL1.buffSize;
-        Array.ConstrainedCopy(VL1.getByte(), 0, this.value, 0, buffSize);
-        int destinationIndex = buffSize;
-        int num5 = VL2.buffSize;
-        Array.ConstrainedCopy(VL2.getByte(), 0, this.value, destinationIndex, num5);
-        destinationIndex = num5 + destinationIndex;
-        int num6 = VL3.buffSize;
-        Array.ConstrainedCopy(VL3.getByte(), 0, this.value, destinationIndex, num6);
-        destinationIndex = num6 + destinationIndex;
-        int num7 = VL4.buffSize;
-        Array.ConstrainedCopy(VL4.getByte(), 0, this.value, destinationIndex, num7);
-        destinationIndex = num7 + destinationIndex;
-        int num8 = VL5.buffSize;
-        Array.ConstrainedCopy(VL5.getByte(), 0, this.value, destinationIndex, num8);
-        destinationIndex = num8 + destinationIndex;
-        int num9 = VL6.buffSize;
-        Array.ConstrainedCopy(VL6.getByte(), 0, this.value, destinationIndex, num9);
-        destinationIndex = num9 + destinationIndex;
-        int num10 = VL7.buffSize;
-        Array.ConstrainedCopy(VL7.getByte(), 0, this.value, destinationIndex, num10);
-        destinationIndex = num10 + destinationIndex;
-        int num11 = VL8.buffSize;
-        Array.ConstrainedCopy(VL8.getByte(), 0, this.value, destinationIndex, num11);
-        destinationIndex = num11 + destinationIndex;
-        int num12 = VL9.buffSize;
-        Array.ConstrainedCopy(VL9.getByte(), 0, this.value, destinationIndex, num12);
+        int size1 = VL1.buffSize;
+        Array.ConstrainedCopy(VL1.getByte(), 0, this.value, 0, size1);
+        int to = size1;
+        int size2 = VL2.buffSize;
+        Array.ConstrainedCopy(VL2.getByte(), 0, this.value, to, size2);
+        to = size2 + to;
+        int size3 = VL3.buffSize;
+        Array.ConstrainedCopy(VL3.getByte(), 0, this.value, to, size3);
+        to = size3 + to;
+        int size4 = VL4.buffSize;
+        Array.ConstrainedCopy(VL4.getByte(), 0, this.value, to, size4);
+        to = size4 + to;
+        int size5 = VL5.buffSize;
+        Array.ConstrainedCopy(VL5.getByte(), 0, this.value, to, size5);
+        to = size5 + to;
+        int size6 = VL6.buffSize;
+        Array.ConstrainedCopy(VL6.getByte(), 0, this.value, to, size6);
+        to = size6 + to;
+        int size7 = VL7.buffSize;
+        Array.ConstrainedCopy(VL7.getByte(), 0, this.value, to, size7);
+        to = size7 + to;
+        int size8 = VL8.buffSize;
+        Array.ConstrainedCopy(VL8.getByte(), 0, this.value, to, size8);
+        to = size8 + to;
+        int size9 = VL9.buffSize;
+        Array.ConstrainedCopy(VL9.getByte(), 0, this.value, to, size9);
         this.calcSize();
         return true;
     }
@@ -838,29 +838,29 @@ internal partial class asn1 : IDisposable
         this.tag = 0x31;
         this.length = (((((((VL1.buffSize + VL2.buffSize) + VL3.buffSize) + VL4.buffSize) + VL5.buffSize) + VL6.buffSize) + VL7.buffSize) + VL8.buffSize);
         this.value = new byte[(int)this.length];
-        int buffSize = VL1.buffSize;
-        Array.ConstrainedCopy(VL1.getByte(), 0, this.value, 0, buffSize);
-        int destinationIndex = buffSize;
-        int num5 = VL2.buffSize;
-        Array.ConstrainedCopy(VL2.getByte(), 0, this.value, destinationIndex, num5);
-        destinationIndex = num5 + destinationIndex;
-        int num6 = VL3.buffSize;
-        Array.ConstrainedCopy(VL3.getByte(), 0, this.value, destinationIndex, num6);
-        destinationIndex = num6 + destinationIndex;
-        int num7 = VL4.buffSize;
-        Array.ConstrainedCopy(VL4.getByte(), 0, this.value, destinationIndex, num7);
-        destinationIndex = num7 + destinationIndex;
-        int num8 = VL5.buffSize;
-        Array.ConstrainedCopy(VL5.getByte(), 0, this.value, destinationIndex, num8);
-        destinationIndex = num8 + destinationIndex;
-        int num9 = VL6.buffSize;
-        Array.ConstrainedCopy(VL6.getByte(), 0, this.value, destinationIndex, num9);
-        destinationIndex = num9 + destinationIndex;
-        int num10 = VL7.buffSize;
-        Array.ConstrainedCopy(VL7.getByte(), 0, this.value, destinationIndex, num10);
-        destinationIndex = num10 + destinationIndex;
-        int num11 = VL8.buffSize;
-        Array.ConstrainedCopy(VL8.getByte(), 0, this.value, destinationIndex, num11);
+        int size1 = VL1.buffSize;
+        Array.ConstrainedCopy(VL1.getByte(), 0, this.value, 0, size1);
+        int to = size1;
+        int size2 = VL2.buffSize;
+        Array.ConstrainedCopy(VL2.getByte(), 0, this.value, to, size2);
+        to = size2 + to;
+        int size3 = VL3.buffSize;
+        Array.ConstrainedCopy(VL3.getByte(), 0, this.value, to, size3);
+        to = size3 + to;
+        int size4 = VL4.buffSize;
+        Array.ConstrainedCopy(VL4.getByte(), 0, this.value, to, size4);
+        to = size4 + to;
+        int size5 = VL5.buffSize;
+        Array.ConstrainedCopy(VL5.getByte(), 0, this.value, to, size5);
+        to = size5 + to;
+        int size6 = VL6.buffSize;
+        Array.ConstrainedCopy(VL6.getByte(), 0, this.value, to, size6);
+        to = size6 + to;
+        int size7 = VL7.buffSize;
+        Array.ConstrainedCopy(VL7.getByte(), 0, this.value, to, size7);
+        to = size7 + to;
+        int size8 = VL8.buffSize;
+        Array.ConstrainedCopy(VL8.getByte(), 0, this.value, to, size8);
         this.calcSize();
         return true;
     }
@@ -871,26 +871,26 @@ internal partial class asn1 : IDisposable
         this.tag = 0x31;
         this.length = ((((((VL1.buffSize + VL2.buffSize) + VL3.buffSize) + VL4.buffSize) + VL5.buffSize) + VL6.buffSize) + VL7.buffSize);
         this.value = new byte[(int)this.length];
-        int buffSize = VL1.buffSize;
-        Array.ConstrainedCopy(VL1.getByte(), 0, this.value, 0, buffSize);
-        int destinationIndex = buffSize;
-        int num5 = VL2.buffSize;
-        Array.ConstrainedCopy(VL2.getByte(), 0, this.value, destinationIndex, num5);
-        destinationIndex = num5 + destinationIndex;
-        int num6 = VL3.buffSize;
-        Array.ConstrainedCopy(VL3.getByte(), 0, this.value, destinationIndex, num6);
-        destinationIndex = num6 + destinationIndex;
-        int num7 = VL4.buffSize;
-        Array.ConstrainedCopy(VL4.getByte(), 0, this.value, destinationIndex, num7);
-        destinationIndex = num7 + destinationIndex;
-        int num8 = VL5.buffSize;
-        Array.ConstrainedCopy(VL5.getByte(), 0, this.value, destinationIndex, num8);
-        destinationIndex = num8 + destinationIndex;
-        int num9 = VL6.buffSize;
-        Array.ConstrainedCopy(VL6.getByte(), 0, this.value, destinationIndex, num9);
-        destinationIndex = num9 + destinationIndex;
-        int num10 = VL7.buffSize;
-        Array.ConstrainedCopy(VL7.getByte(), 0, this.value, destinationIndex, num10);
+        int size1 = VL1.buffSize;
+        Array.ConstrainedCopy(VL1.getByte(), 0, this.value, 0, size1);
+        int to = size1;
+        int size2 = VL2.buffSize;
+        Array.ConstrainedCopy(VL2.getByte(), 0, this.value, to, size2);
+        to = size2 + to;
+        int size3 = VL3.buffSize;
+        Array.ConstrainedCopy(VL3.getByte(), 0, this.value, to, size3);
+        to = size3 + to;
+        int size4 = VL4.buffSize;
+        Array.ConstrainedCopy(VL4.getByte(), 0, this.value, to, size4);
+        to = size4 + to;
+        int size5 = VL5.buffSize;
+        Array.ConstrainedCopy(VL5.getByte(), 0, this.value, to, size5);
+        to = size5 + to;
+        int size6 = VL6.buffSize;
+        Array.ConstrainedCopy(VL6.getByte(), 0, this.value, to, size6);
+        to = size6 + to;
+        int size7 = VL7.buffSize;
+        Array.ConstrainedCopy(VL7.getByte(), 0, this.value, to, size7);
         this.calcSize();
         return true;
     }
@@ -901,23 +901,23 @@ internal partial class asn1 : IDisposable
         this.tag = 0x31;
         this.length = (((((VL1.buffSize + VL2.buffSize) + VL3.buffSize) + VL4.buffSize) + VL5.buffSize) + VL6.buffSize);
         this.value = new byte[(int)this.length];
-        int buffSize = VL1.buffSize;
-        Array.ConstrainedCopy(VL1.getByte(), 0, this.value, 0, buffSize);
-        int destinationIndex = buffSize;
-        int num5 = VL2.buffSize;
-        Array.ConstrainedCopy(VL2.getByte(), 0, this.value, destinationIndex, num5);
-        destinationIndex = num5 + destinationIndex;
-        int num6 = VL3.buffSize;
-        Array.ConstrainedCopy(VL3.getByte(), 0, this.value, destinationIndex, num6);
-        destinationIndex = num6 + destinationIndex;
-        int num7 = VL4.buffSize;
-        Array.ConstrainedCopy(VL4.getByte(), 0, this.value, destinationIndex, num7);
-        destinationIndex = num7 + destinationIndex;
-        int num8 = VL5.buffSize;
-        Array.ConstrainedCopy(VL5.getByte(), 0, this.value, destinationIndex, num8);
-        destinationIndex = num8 + destinationIndex;
-        int num9 = VL6.buffSize;
-        Array.ConstrainedCopy(VL6.getByte(), 0, this.value, destinationIndex, num9);
+        int size1 = VL1.buffSize;
+        Array.ConstrainedCopy(VL1.getByte(), 0, this.value, 0, size1);
+        int to = size1;
+        int size2 = VL2.buffSize;
+        Array.ConstrainedCopy(VL2.getByte(), 0, this.value, to, size2);
+        to = size2 + to;
+        int size3 = VL3.buffSize;
+        Array.ConstrainedCopy(VL3.getByte(), 0, this.value, to, size3);
+        to = size3 + to;
+        int size4 = VL4.buffSize;
+        Array.ConstrainedCopy(VL4.getByte(), 0, this.value, to, size4);
+        to = size4 + to;
+        int size5 = VL5.buffSize;
+        Array.ConstrainedCopy(VL5.getByte(), 0, this.value, to, size5);
+        to = size5 + to;
+        int size6 = VL6.buffSize;
+        Array.ConstrainedCopy(VL6.getByte(), 0, this.value, to, size6);
         this.calcSize();
         return true;
     }
@@ -928,20 +928,20 @@ internal partial class asn1 : IDisposable
         this.tag = 0x31;
         this.length = ((((VL1.buffSize + VL2.buffSize) + VL3.buffSize) + VL4.buffSize) + VL5.buffSize);
         this.value = new byte[(int)this.length];
-        int buffSize = VL1.buffSize;
-        Array.ConstrainedCopy(VL1.getByte(), 0, this.value, 0, buffSize);
-        int destinationIndex = buffSize;
-        int num5 = VL2.buffSize;
-        Array.ConstrainedCopy(VL2.getByte(), 0, this.value, destinationIndex, num5);
-        destinationIndex = num5 + destinationIndex;
-        int num6 = VL3.buffSize;
-        Array.ConstrainedCopy(VL3.getByte(), 0, this.value, destinationIndex, num6);
-        destinationIndex = num6 + destinationIndex;
-        int num7 = VL4.buffSize;
-        Array.ConstrainedCopy(VL4.getByte(), 0, this.value, destinationIndex, num7);
-        destinationIndex = num7 + destinationIndex;
-        int num8 = VL5.buffSize;
-        Array.ConstrainedCopy(VL5.getByte(), 0, this.value, destinationIndex, num8);
+        int size1 = VL1.buffSize;
+        Array.ConstrainedCopy(VL1.getByte(), 0, this.value, 0, size1);
+        int to = size1;
+        int size2 = VL2.buffSize;
+        Array.ConstrainedCopy(VL2.getByte(), 0, this.value, to, size2);
+        to = size2 + to;
+        int size3 = VL3.buffSize;
+        Array.ConstrainedCopy(VL3.getByte(), 0, this.value, to, size3);
+        to = size3 + to;
+        int size4 = VL4.buffSize;
+        Array.ConstrainedCopy(VL4.getByte(), 0, this.value, to, size4);
+        to = size4 + to;
+        int size5 = VL5.buffSize;
+        Array.ConstrainedCopy(VL5.getByte(), 0, this.value, to, size5);
         this.calcSize();
         return true;
     }
@@ -952,17 +952,17 @@ internal partial class asn1 : IDisposable
         this.tag = 0x31;
         this.length = (((VL1.buffSize + VL2.buffSize) + VL3.buffSize) + VL4.buffSize);
         this.value = new byte[(int)this.length];
-        int buffSize = VL1.buffSize;
-        Array.ConstrainedCopy(VL1.getByte(), 0, this.value, 0, buffSize);
-        int destinationIndex = buffSize;
-        int num5 = VL2.buffSize;
-        Array.ConstrainedCopy(VL2.getByte(), 0, this.value, destinationIndex, num5);
-        destinationIndex = num5 + destinationIndex;
-        int num6 = VL3.buffSize;
-        Array.ConstrainedCopy(VL3.getByte(), 0, this.value, destinationIndex, num6);
-        destinationIndex = num6 + destinationIndex;
-        int num7 = VL4.buffSize;
-        Array.ConstrainedCopy(VL4.getByte(), 0, this.value, destinationIndex, num7);
+        int size1 = VL1.buffSize;
+        Array.ConstrainedCopy(VL1.getByte(), 0, this.value, 0, size1);
+        int to = size1;
+        int size2 = VL2.buffSize;
+        Array.ConstrainedCopy(VL2.getByte(), 0, this.value, to, size2);
+        to = size2 + to;
+        int size3 = VL3.buffSize;
+        Array.ConstrainedCopy(VL3.getByte(), 0, this.value, to, size3);
+        to = size3 + to;
+        int size4 = VL4.buffSize;
+        Array.ConstrainedCopy(VL4.getByte(), 0, this.value, to, size4);
         this.calcSize();
         return true;
     }
@@ -973,14 +973,14 @@ internal partial class asn1 : IDisposable
         this.tag = 0x31;
         this.length = ((VL1.buffSize + VL2.buffSize) + VL3.buffSize);
         this.value = new byte[(int)this.length];
-        int buffSize = VL1.buffSize;
-        Array.ConstrainedCopy(VL1.getByte(), 0, this.value, 0, buffSize);
-        int destinationIndex = buffSize;
-        int num5 = VL2.buffSize;
-        Array.ConstrainedCopy(VL2.getByte(), 0, this.value, destinationIndex, num5);
-        destinationIndex = num5 + destinationIndex;
-        int num6 = VL3.buffSize;
-        Array.ConstrainedCopy(VL3.getByte(), 0, this.value, destinationIndex, num6);
+        int size1 = VL1.buffSize;
+        Array.ConstrainedCopy(VL1.getByte(), 0, this.value, 0, size1);
+        int to = size1;
+        int size2 = VL2.buffSize;
+        Array.ConstrainedCopy(VL2.getByte(), 0, this.value, to, size2);
+        to = size2 + to;
+        int size3 = VL3.buffSize;
+        Array.ConstrainedCopy(VL3.getByte(), 0, this.value, to, size3);
         this.calcSize();
         return true;
     }
@@ -991,10 +991,10 @@ internal partial class asn1 : IDisposable
         this.tag = 0x31;
         this.length = VL1.buffSize + VL2.buffSize;
         this.value = new byte[(int)this.length];
-        int buffSize = VL1.buffSize;
-        Array.ConstrainedCopy(VL1.getByte(), 0, this.value, 0, buffSize);
-        int num4 = VL2.buffSize;
-        Array.ConstrainedCopy(VL2.getByte(), 0, this.value, buffSize, num4);
+        int size1 = VL1.buffSize;
+        Array.ConstrainedCopy(VL1.getByte(), 0, this.value, 0, size1);
+        int size2 = VL2.buffSize;
+        Array.ConstrainedCopy(VL2.getByte(), 0, this.value, size1, size2);
         this.calcSize();
         return true;
     }
@@ -1005,8 +1005,8 @@ internal partial class asn1 : IDisposable
         this.tag = 0x31;
         this.length = VL1.buffSize;
         this.value = new byte[(int)this.length];
-        int buffSize = VL1.buffSize;
-        Array.ConstrainedCopy(VL1.getByte(), 0, this.value, 0, buffSize);
+        int size1 = VL1.buffSize;
+        Array.ConstrainedCopy(VL1.getByte(), 0, this.value, 0, size1);
         this.calcSize();
         return true;
     }
@@ -1035,32 +1035,32 @@ internal partial class asn1 : IDisposable
         this.tag = 0x80;
         this.length = ((((((((VL1.buffSize + VL2.buffSize) + VL3.buffSize) + VL4.buffSize) + VL5.buffSize) + VL6.buffSize) + VL7.buffSize) + VL8.buffSize) + VL9.buffSize);
         this.value = new byte[(int)this.length];
-        int buffSize = VL1.buffSize;
-        Array.ConstrainedCopy(VL1.getByte(), 0, this.value, 0, buffSize);
-        int destinationIndex = buffSize;
-        int num5 = VL2.buffSize;
-        Array.ConstrainedCopy(VL2.getByte(), 0, this.value, destinationIndex, num5);
-        destinationIndex = num5 + destinationIndex;
-        int num6 = VL3.buffSize;
-        Array.ConstrainedCopy(VL3.getByte(), 0, this.value, destinationIndex, num6);
-        destinationIndex = num6 + destinationIndex;
-        int num7 = VL4.buffSize;
-        Array.ConstrainedCopy(VL4.getByte(), 0, this.value, destinationIndex, num7);
-        destinationIndex = num7 + destinationIndex;
-        int num8 = VL5.buffSize;
-        Array.ConstrainedCopy(VL5.getByte(), 0, this.value, destinationIndex, num8);
-        destinationIndex = num8 + destinationIndex;
-        int num9 = VL6.buffSize;
-        Array.ConstrainedCopy(VL6.getByte(), 0, this.value, destinationIndex, num9);
-        destinationIndex = num9 + destinationIndex;
-        int num10 = VL7.buffSize;
-        Array.ConstrainedCopy(VL7.getByte(), 0, this.value, destinationIndex, num10);
-        destinationIndex = num10 + destinationIndex;
-        int num11 = VL8.buffSize;
-        Array.ConstrainedCopy(VL8.getByte(), 0, this.value, destinationIndex, num11);
-        destinationIndex = num11 + destinationIndex;
-        int num12 = VL9.buffSize;
-        Array.ConstrainedCopy(VL9.getByte(), 0, this.value, destinationIndex, num12);
+        int size1 = VL1.buffSize;
+        Array.ConstrainedCopy(VL1.getByte(), 0, this.value, 0, size1);
+        int to = size1;
+        int size2 = VL2.buffSize;
+        Array.ConstrainedCopy(VL2.getByte(), 0, this.value, to, size2);
+        to = size2 + to;
+        int size3 = VL3.buffSize;
+        Array.ConstrainedCopy(VL3.getByte(), 0, this.value, to, size3);
+        to = size3 + to;
+        int size4 = VL4.buffSize;
+        Array.ConstrainedCopy(VL4.getByte(), 0, this.value, to, size4);
+        to = size4 + to;
+        int size5 = VL5.buffSize;
+        Array.ConstrainedCopy(VL5.getByte(), 0, this.value, to, size5);
+        to = size5 + to;
+        int size6 = VL6.buffSize;
+        Array.ConstrainedCopy(VL6.getByte(), 0, this.value, to, size6);
+        to = size6 + to;
+        int size7 = VL7.buffSize;
+        Array.ConstrainedCopy(VL7.getByte(), 0, this.value, to, size7);
+        to = size7 + to;
+        int size8 = VL8.buffSize;
+        Array.ConstrainedCopy(VL8.getByte(), 0, this.value, to, size8);
+        to = size8 + to;
+        int size9 = VL9.buffSize;
+        Array.ConstrainedCopy(VL9.getByte(), 0, this.value, to, size9);
         this.calcSize();
         return true;
     }
@@ -1071,29 +1071,29 @@ internal partial class asn1 : IDisposable
         this.tag = 0x80;
         this.length = (((((((VL1.buffSize + VL2.buffSize) + VL3.buffSize) + VL4.buffSize) + VL5.buffSize) + VL6.buffSize) + VL7.buffSize) + VL8.buffSize);
         this.value = new byte[(int)this.length];
-        int buffSize = VL1.buffSize;
-        Array.ConstrainedCopy(VL1.getByte(), 0, this.value, 0, buffSize);
-        int destinationIndex = buffSize;
-        int num5 = VL2.buffSize;
-        Array.ConstrainedCopy(VL2.getByte(), 0, this.value, destinationIndex, num5);
-        destinationIndex = num5 + destinationIndex;
-        int num6 = VL3.buffSize;
-        Array.ConstrainedCopy(VL3.getByte(), 0, this.value, destinationIndex, num6);
-        destinationIndex = num6 + destinationIndex;
-        int num7 = VL4.buffSize;
-        Array.ConstrainedCopy(VL4.getByte(), 0, this.value, destinationIndex, num7);
-        destinationIndex = num7 + destinationIndex;
-        int num8 = VL5.buffSize;
-        Array.ConstrainedCopy(VL5.getByte(), 0, this.value, destinationIndex, num8);
-        destinationIndex = num8 + destinationIndex;
-        int num9 = VL6.buffSize;
-        Array.ConstrainedCopy(VL6.getByte(), 0, this.value, destinationIndex, num9);
-        destinationIndex = num9 + destinationIndex;
-        int num10 = VL7.buffSize;
-        Array.ConstrainedCopy(VL7.getByte(), 0, this.value, destinationIndex, num10);
-        destinationIndex = num10 + destinationIndex;
-        int num11 = VL8.buffSize;
-        Array.ConstrainedCopy(VL8.getByte(), 0, this.value, destinationIndex, num11);
+        int size1 = VL1.buffSize;
+        Array.ConstrainedCopy(VL1.getByte(), 0, this.value, 0, size1);
+        int to = size1;
+        int size2 = VL2.buffSize;
+        Array.ConstrainedCopy(VL2.getByte(), 0, this.value, to, size2);
+        to = size2 + to;
+        int size3 = VL3.buffSize;
+        Array.ConstrainedCopy(VL3.getByte(), 0, this.value, to, size3);
+        to = size3 + to;
+        int size4 = VL4.buffSize;
+        Array.ConstrainedCopy(VL4.getByte(), 0, this.value, to, size4);
+        to = size4 + to;
+        int size5 = VL5.buffSize;
+        Array.ConstrainedCopy(VL5.getByte(), 0, this.value, to, size5);
+        to = size5 + to;
+        int size6 = VL6.buffSize;
+        Array.ConstrainedCopy(VL6.getByte(), 0, this.value, to, size6);
+        to = size6 + to;
+        int size7 = VL7.buffSize;
+        Array.ConstrainedCopy(VL7.getByte(), 0, this.value, to, size7);
+        to = size7 + to;
+        int size8 = VL8.buffSize;
+        Array.ConstrainedCopy(VL8.getByte(), 0, this.value, to, size8);
         this.calcSize();
         return true;
     }
@@ -1104,26 +1104,26 @@ internal partial class asn1 : IDisposable
         this.tag = 0x80;
         this.length = ((((((VL1.buffSize + VL2.buffSize) + VL3.buffSize) + VL4.buffSize) + VL5.buffSize) + VL6.buffSize) + VL7.buffSize);
         this.value = new byte[(int)this.length];
-        int buffSize = VL1.buffSize;
-        Array.ConstrainedCopy(VL1.getByte(), 0, this.value, 0, buffSize);
-        int destinationIndex = buffSize;
-        int num5 = VL2.buffSize;
-        Array.ConstrainedCopy(VL2.getByte(), 0, this.value, destinationIndex, num5);
-        destinationIndex = num5 + destinationIndex;
-        int num6 = VL3.buffSize;
-        Array.ConstrainedCopy(VL3.getByte(), 0, this.value, destinationIndex, num6);
-        destinationIndex = num6 + destinationIndex;
-        int num7 = VL4.buffSize;
-        Array.ConstrainedCopy(VL4.getByte(), 0, this.value, destinationIndex, num7);
-        destinationIndex = num7 + destinationIndex;
-        int num8 = VL5.buffSize;
-        Array.ConstrainedCopy(VL5.getByte(), 0, this.value, destinationIndex, num8);
-        destinationIndex = num8 + destinationIndex;
-        int num9 = VL6.buffSize;
-        Array.ConstrainedCopy(VL6.getByte(), 0, this.value, destinationIndex, num9);
-        destinationIndex = num9 + destinationIndex;
-        int num10 = VL7.buffSize;
-        Array.ConstrainedCopy(VL7.getByte(), 0, this.value, destinationIndex, num10);
+        int size1 = VL1.buffSize;
+        Array.ConstrainedCopy(VL1.getByte(), 0, this.value, 0, size1);
+        int to = size1;
+        int size2 = VL2.buffSize;
+        Array.ConstrainedCopy(VL2.getByte(), 0, this.value, to, size2);
+        to = size2 + to;
+        int size3 = VL3.buffSize;
+        Array.ConstrainedCopy(VL3.getByte(), 0, this.value, to, size3);
+        to = size3 + to;
+        int size4 = VL4.buffSize;
+        Array.ConstrainedCopy(VL4.getByte(), 0, this.value, to, size4);
+        to = size4 + to;
+        int size5 = VL5.buffSize;
+        Array.ConstrainedCopy(VL5.getByte(), 0, this.value, to, size5);
+        to = size5 + to;
+        int size6 = VL6.buffSize;
+        Array.ConstrainedCopy(VL6.getByte(), 0, this.value, to, size6);
+        to = size6 + to;
+        int size7 = VL7.buffSize;
+        Array.ConstrainedCopy(VL7.getByte(), 0, this.value, to, size7);
         this.calcSize();
         return true;
     }
@@ -1134,23 +1134,23 @@ internal partial class asn1 : IDisposable
         this.tag = 0x80;
         this.length = (((((VL1.buffSize + VL2.buffSize) + VL3.buffSize) + VL4.buffSize) + VL5.buffSize) + VL6.buffSize);
         this.value = new byte[(int)this.length];
-        int buffSize = VL1.buffSize;
-        Array.ConstrainedCopy(VL1.getByte(), 0, this.value, 0, buffSize);
-        int destinationIndex = buffSize;
-        int num5 = VL2.buffSize;
-        Array.ConstrainedCopy(VL2.getByte(), 0, this.value, destinationIndex, num5);
-        destinationIndex = num5 + destinationIndex;
-        int num6 = VL3.buffSize;
-        Array.ConstrainedCopy(VL3.getByte(), 0, this.value, destinationIndex, num6);
-        destinationIndex = num6 + destinationIndex;
-        int num7 = VL4.buffSize;
-        Array.ConstrainedCopy(VL4.getByte(), 0, this.value, destinationIndex, num7);
-        destinationIndex = num7 + destinationIndex;
-        int num8 = VL5.buffSize;
-        Array.ConstrainedCopy(VL5.getByte(), 0, this.value, destinationIndex, num8);
-        destinationIndex = num8 + destinationIndex;
-        int num9 = VL6.buffSize;
-        Array.ConstrainedCopy(VL6.getByte(), 0, this.value, destinationIndex, num9);
+        int size1 = VL1.buffSize;
+        Array.ConstrainedCopy(VL1.getByte(), 0, this.value, 0, size1);
+        int to = size1;
+        int size2 = VL2.buffSize;
+        Array.ConstrainedCopy(VL2.getByte(), 0, this.value, to, size2);
+        to = size2 + to;
+        int size3 = VL3.buffSize;
+        Array.ConstrainedCopy(VL3.getByte(), 0, this.value, to, size3);
+        to = size3 + to;
+        int size4 = VL4.buffSize;
+        Array.ConstrainedCopy(VL4.getByte(), 0, this.value, to, size4);
+        to = size4 + to;
+        int size5 = VL5.buffSize;
+        Array.ConstrainedCopy(VL5.getByte(), 0, this.value, to, size5);
+        to = size5 + to;
+        int size6 = VL6.buffSize;
+        Array.ConstrainedCopy(VL6.getByte(), 0, this.value, to, size6);
         this.calcSize();
         return true;
     }
@@ -1161,20 +1161,20 @@ internal partial class asn1 : IDisposable
         this.tag = 0x80;
         this.length = ((((VL1.buffSize + VL2.buffSize) + VL3.buffSize) + VL4.buffSize) + VL5.buffSize);
         this.value = new byte[(int)this.length];
-        int buffSize = VL1.buffSize;
-        Array.ConstrainedCopy(VL1.getByte(), 0, this.value, 0, buffSize);
-        int destinationIndex = buffSize;
-        int num5 = VL2.buffSize;
-        Array.ConstrainedCopy(VL2.getByte(), 0, this.value, destinationIndex, num5);
-        destinationIndex = num5 + destinationIndex;
-        int num6 = VL3.buffSize;
-        Array.ConstrainedCopy(VL3.getByte(), 0, this.value, destinationIndex, num6);
-        destinationIndex = num6 + destinationIndex;
-        int num7 = VL4.buffSize;
-        Array.ConstrainedCopy(VL4.getByte(), 0, this.value, destinationIndex, num7);
-        destinationIndex = num7 + destinationIndex;
-        int num8 = VL5.buffSize;
-        Array.ConstrainedCopy(VL5.getByte(), 0, this.value, destinationIndex, num8);
+        int size1 = VL1.buffSize;
+        Array.ConstrainedCopy(VL1.getByte(), 0, this.value, 0, size1);
+        int to = size1;
+        int size2 = VL2.buffSize;
+        Array.ConstrainedCopy(VL2.getByte(), 0, this.value, to, size2);
+        to = size2 + to;
+        int size3 = VL3.buffSize;
+        Array.ConstrainedCopy(VL3.getByte(), 0, this.value, to, size3);
+        to = size3 + to;
+        int size4 = VL4.buffSize;
+        Array.ConstrainedCopy(VL4.getByte(), 0, this.value, to, size4);
+        to = size4 + to;
+        int size5 = VL5.buffSize;
+        Array.ConstrainedCopy(VL5.getByte(), 0, this.value, to, size5);
         this.calcSize();
         return true;
     }
@@ -1185,17 +1185,17 @@ internal partial class asn1 : IDisposable
         this.tag = 0x80;
         this.length = (((VL1.buffSize + VL2.buffSize) + VL3.buffSize) + VL4.buffSize);
         this.value = new byte[(int)this.length];
-        int buffSize = VL1.buffSize;
-        Array.ConstrainedCopy(VL1.getByte(), 0, this.value, 0, buffSize);
-        int destinationIndex = buffSize;
-        int num5 = VL2.buffSize;
-        Array.ConstrainedCopy(VL2.getByte(), 0, this.value, destinationIndex, num5);
-        destinationIndex = num5 + destinationIndex;
-        int num6 = VL3.buffSize;
-        Array.ConstrainedCopy(VL3.getByte(), 0, this.value, destinationIndex, num6);
-        destinationIndex = num6 + destinationIndex;
-        int num7 = VL4.buffSize;
-        Array.ConstrainedCopy(VL4.getByte(), 0, this.value, destinationIndex, num7);
+        int size1 = VL1.buffSize;
+        Array.ConstrainedCopy(VL1.getByte(), 0, this.value, 0, size1);
+        int to = size1;
+        int size2 = VL2.buffSize;
+        Array.ConstrainedCopy(VL2.getByte(), 0, this.value, to, size2);
+        to = size2 + to;
+        int size3 = VL3.buffSize;
+        Array.ConstrainedCopy(VL3.getByte(), 0, this.value, to, size3);
+        to = size3 + to;
+        int size4 = VL4.buffSize;
+        Array.ConstrainedCopy(VL4.getByte(), 0, this.value, to, size4);
         this.calcSize();
         return true;
     }
@@ -1206,14 +1206,14 @@ internal partial class asn1 : IDisposable
         this.tag = 0x80;
         this.length = ((VL1.buffSize + VL2.buffSize) + VL3.buffSize);
         this.value = new byte[(int)this.length];
-        int buffSize = VL1.buffSize;
-        Array.ConstrainedCopy(VL1.getByte(), 0, this.value, 0, buffSize);
-        int destinationIndex = buffSize;
-        int num5 = VL2.buffSize;
-        Array.ConstrainedCopy(VL2.getByte(), 0, this.value, destinationIndex, num5);
-        destinationIndex = num5 + destinationIndex;
-        int num6 = VL3.buffSize;
-        Array.ConstrainedCopy(VL3.getByte(), 0, this.value, destinationIndex, num6);
+        int size1 = VL1.buffSize;
+        Array.ConstrainedCopy(VL1.getByte(), 0, this.value, 0, size1);
+        int to = size1;
+        int size2 = VL2.buffSize;
+        Array.ConstrainedCopy(VL2.getByte(), 0, this.value, to, size2);
+        to = size2 + to;
+        int size3 = VL3.buffSize;
+        Array.ConstrainedCopy(VL3.getByte(), 0, this.value, to, size3);
         this.calcSize();
         return true;
     }
@@ -1224,10 +1224,10 @@ internal partial class asn1 : IDisposable
         this.tag = 0x80;
         this.length = VL1.buffSize + VL2.buffSize;
         this.value = new byte[(int)this.length];
-        int buffSize = VL1.buffSize;
-        Array.ConstrainedCopy(VL1.getByte(), 0, this.value, 0, buffSize);
-        int num4 = VL2.buffSize;
-        Array.ConstrainedCopy(VL2.getByte(), 0, this.value, buffSize, num4);
+        int size1 = VL1.buffSize;
+        Array.ConstrainedCopy(VL1.getByte(), 0, this.value, 0, size1);
+        int size2 = VL2.buffSize;
+        Array.ConstrainedCopy(VL2.getByte(), 0, this.value, size1, size2);
         this.calcSize();
         return true;
     }
@@ -1238,8 +1238,8 @@ internal partial class asn1 : IDisposable
         this.tag = 0x80;
         this.length = VL1.buffSize;
         this.value = new byte[(int)this.length];
-        int buffSize = VL1.buffSize;
-        Array.ConstrainedCopy(VL1.getByte(), 0, this.value, 0, buffSize);
+        int size1 = VL1.buffSize;
+        Array.ConstrainedCopy(VL1.getByte(), 0, this.value, 0, size1);
         this.calcSize();
         return true;
     }
@@ -1272,7 +1272,7 @@ internal partial class asn1 : IDisposable
 
     /// <summary>
     /// Encodes dotted text such as "1.2.840" into OID content bytes. At least two arcs are needed,
-    /// or indexing strArray throws. An arc that is not a number makes Convert throw, and nothing
+    /// or indexing arcs throws. An arc that is not a number makes Convert throw, and nothing
     /// here catches that.
     /// </summary>
     [return: MarshalAs(UnmanagedType.U1)]
@@ -1292,7 +1292,7 @@ internal partial class asn1 : IDisposable
     public bool setCS83(byte[] VL)
     {
         this.tag = 0x83;
-        // num3 counts the base-128 digits of the arc. 840 divides once to 6, so num3 is 2.
+        // octets counts the base-128 digits of the arc. 840 divides once to 6, so octets is 2.
         this.length = VL.Length;
         this.value = new byte[(int)this.length];
         VL.CopyTo(this.value, 0);
@@ -1327,7 +1327,7 @@ internal partial class asn1 : IDisposable
     }
 
     /// <summary>
-    /// num6 is the number of bytes written, so only that prefix of buffer is kept.
+    /// to is the number of bytes written, so only that prefix of encoded is kept.
     /// </summary>
     [return: MarshalAs(UnmanagedType.U1)]
     public bool setCS86(byte[] VL)
@@ -1450,53 +1450,53 @@ internal partial class asn1 : IDisposable
     {
         // The decoded buffer must hold at least a tag and a length byte. A shorter one throws
         // IndexOutOfRangeException when the second byte is read.
-        byte[] buffer = Module1.hex2byte(VL);
-        byte num = buffer[1];
+        byte[] data = Module1.hex2byte(VL);
+        byte lenByte = data[1];
         // A second byte of exactly 0x80 is the indefinite-length marker. In that case every byte
         // after the two header bytes becomes the value, whatever it contains.
-        if (num.Equals((byte)0x80))
+        if (lenByte.Equals((byte)0x80))
         {
-            this.tag = buffer[0];
-            this.length = buffer.Length - 2;
-            int num5 = (int)this.length;
-            this.value = new byte[num5];
-            Array.ConstrainedCopy(buffer, 2, this.value, 0, num5);
+            this.tag = data[0];
+            this.length = data.Length - 2;
+            int count = (int)this.length;
+            this.value = new byte[count];
+            Array.ConstrainedCopy(data, 2, this.value, 0, count);
         }
         else
         {
-            int num6;
-            long num4;
-            this.tag = buffer[0];
-            num = buffer[1];
-            if ((num & 0x80) != 0)
+            int offset;
+            long len;
+            this.tag = data[0];
+            lenByte = data[1];
+            if ((lenByte & 0x80) != 0)
             {
-                num4 = 0L;
+                len = 0L;
                 // In long form, the low seven bits of the second byte give how many length bytes
                 // follow, most significant first. For 82 01 2C the length is 0x012C = 300 and the
                 // content starts at index 4.
-                for (num6 = 0; num6 < (num & 0x7f); num6++)
+                for (offset = 0; offset < (lenByte & 0x7f); offset++)
                 {
-                    num4 = buffer[num6 + 2] + (num4 * 0x100L);
+                    len = data[offset + 2] + (len * 0x100L);
                     // The check runs on every step. A run of many length bytes therefore stops as
                     // soon as the running value passes the buffer size, well before the long could
                     // overflow.
-                    checkLength(num4, 0, buffer.Length);
+                    checkLength(len, 0, data.Length);
                 }
-                this.length = num4;
+                this.length = len;
                 // Content begins after the tag, the count byte and the length bytes it counts.
-                num6 = (buffer[1] & 0x7f) + 2;
+                offset = (data[1] & 0x7f) + 2;
             }
             else
             {
-                this.length = num;
-                num6 = 2;
+                this.length = lenByte;
+                offset = 2;
             }
             // Throws ArgumentException when the content does not fit after the header. By then tag
             // and length already hold the new values, while value keeps the old one.
-            checkLength(this.length, num6, buffer.Length);
-            int destinationIndex = (int)this.length;
-            this.value = new byte[destinationIndex];
-            Array.ConstrainedCopy(buffer, num6, this.value, 0, destinationIndex);
+            checkLength(this.length, offset, data.Length);
+            int count = (int)this.length;
+            this.value = new byte[count];
+            Array.ConstrainedCopy(data, offset, this.value, 0, count);
         }
         this.calcSize();
         return true;
@@ -1506,42 +1506,42 @@ internal partial class asn1 : IDisposable
     public bool setBASE64(string VL)
     {
         // Same parsing as setHEXA, with the bytes decoded from Base64 text.
-        byte[] buffer = Module1.base642byte(VL);
-        byte num = buffer[1];
-        if (num.Equals((byte)0x80))
+        byte[] data = Module1.base642byte(VL);
+        byte lenByte = data[1];
+        if (lenByte.Equals((byte)0x80))
         {
-            this.tag = buffer[0];
-            this.length = buffer.Length - 2;
-            int num5 = (int)this.length;
-            this.value = new byte[num5];
-            Array.ConstrainedCopy(buffer, 2, this.value, 0, num5);
+            this.tag = data[0];
+            this.length = data.Length - 2;
+            int count = (int)this.length;
+            this.value = new byte[count];
+            Array.ConstrainedCopy(data, 2, this.value, 0, count);
         }
         else
         {
-            int num6;
-            long num4;
-            this.tag = buffer[0];
-            num = buffer[1];
-            if ((num & 0x80) != 0)
+            int offset;
+            long len;
+            this.tag = data[0];
+            lenByte = data[1];
+            if ((lenByte & 0x80) != 0)
             {
-                num4 = 0L;
-                for (num6 = 0; num6 < (num & 0x7f); num6++)
+                len = 0L;
+                for (offset = 0; offset < (lenByte & 0x7f); offset++)
                 {
-                    num4 = buffer[num6 + 2] + (num4 * 0x100L);
-                    checkLength(num4, 0, buffer.Length);
+                    len = data[offset + 2] + (len * 0x100L);
+                    checkLength(len, 0, data.Length);
                 }
-                this.length = num4;
-                num6 = (buffer[1] & 0x7f) + 2;
+                this.length = len;
+                offset = (data[1] & 0x7f) + 2;
             }
             else
             {
-                this.length = num;
-                num6 = 2;
+                this.length = lenByte;
+                offset = 2;
             }
-            checkLength(this.length, num6, buffer.Length);
-            int destinationIndex = (int)this.length;
-            this.value = new byte[destinationIndex];
-            Array.ConstrainedCopy(buffer, num6, this.value, 0, destinationIndex);
+            checkLength(this.length, offset, data.Length);
+            int count = (int)this.length;
+            this.value = new byte[count];
+            Array.ConstrainedCopy(data, offset, this.value, 0, count);
         }
         this.calcSize();
         return true;
@@ -1551,42 +1551,42 @@ internal partial class asn1 : IDisposable
     public bool setFILE(string VL)
     {
         // Same parsing as setHEXA, with the bytes read from the file at VL.
-        byte[] buffer = Module1.file2byte(VL);
-        byte num = buffer[1];
-        if (num.Equals((byte)0x80))
+        byte[] data = Module1.file2byte(VL);
+        byte lenByte = data[1];
+        if (lenByte.Equals((byte)0x80))
         {
-            this.tag = buffer[0];
-            this.length = buffer.Length - 2;
-            int num5 = (int)this.length;
-            this.value = new byte[num5];
-            Array.ConstrainedCopy(buffer, 2, this.value, 0, num5);
+            this.tag = data[0];
+            this.length = data.Length - 2;
+            int count = (int)this.length;
+            this.value = new byte[count];
+            Array.ConstrainedCopy(data, 2, this.value, 0, count);
         }
         else
         {
-            int num6;
-            long num4;
-            this.tag = buffer[0];
-            num = buffer[1];
-            if ((num & 0x80) != 0)
+            int offset;
+            long len;
+            this.tag = data[0];
+            lenByte = data[1];
+            if ((lenByte & 0x80) != 0)
             {
-                num4 = 0L;
-                for (num6 = 0; num6 < (num & 0x7f); num6++)
+                len = 0L;
+                for (offset = 0; offset < (lenByte & 0x7f); offset++)
                 {
-                    num4 = buffer[num6 + 2] + (num4 * 0x100L);
-                    checkLength(num4, 0, buffer.Length);
+                    len = data[offset + 2] + (len * 0x100L);
+                    checkLength(len, 0, data.Length);
                 }
-                this.length = num4;
-                num6 = (buffer[1] & 0x7f) + 2;
+                this.length = len;
+                offset = (data[1] & 0x7f) + 2;
             }
             else
             {
-                this.length = num;
-                num6 = 2;
+                this.length = lenByte;
+                offset = 2;
             }
-            checkLength(this.length, num6, buffer.Length);
-            int destinationIndex = (int)this.length;
-            this.value = new byte[destinationIndex];
-            Array.ConstrainedCopy(buffer, num6, this.value, 0, destinationIndex);
+            checkLength(this.length, offset, data.Length);
+            int count = (int)this.length;
+            this.value = new byte[count];
+            Array.ConstrainedCopy(data, offset, this.value, 0, count);
         }
         this.calcSize();
         return true;
@@ -1599,39 +1599,39 @@ internal partial class asn1 : IDisposable
     public bool setChar(byte[] VL)
     {
         this.tag = VL[0];
-        byte num = VL[1];
-        if (num.Equals((byte)0x80))
+        byte lenByte = VL[1];
+        if (lenByte.Equals((byte)0x80))
         {
             this.length = VL.Length - 2;
-            int num5 = (int)this.length;
-            this.value = new byte[num5];
-            Array.ConstrainedCopy(VL, 2, this.value, 0, num5);
+            int count = (int)this.length;
+            this.value = new byte[count];
+            Array.ConstrainedCopy(VL, 2, this.value, 0, count);
         }
         else
         {
-            int num6;
-            long num4;
-            num = VL[1];
-            if ((num & 0x80) != 0)
+            int offset;
+            long len;
+            lenByte = VL[1];
+            if ((lenByte & 0x80) != 0)
             {
-                num4 = 0L;
-                for (num6 = 0; num6 < (num & 0x7f); num6++)
+                len = 0L;
+                for (offset = 0; offset < (lenByte & 0x7f); offset++)
                 {
-                    num4 = VL[num6 + 2] + (num4 * 0x100L);
-                    checkLength(num4, 0, VL.Length);
+                    len = VL[offset + 2] + (len * 0x100L);
+                    checkLength(len, 0, VL.Length);
                 }
-                this.length = num4;
-                num6 = (VL[1] & 0x7f) + 2;
+                this.length = len;
+                offset = (VL[1] & 0x7f) + 2;
             }
             else
             {
-                this.length = num;
-                num6 = 2;
+                this.length = lenByte;
+                offset = 2;
             }
-            checkLength(this.length, num6, VL.Length);
-            int destinationIndex = (int)this.length;
-            this.value = new byte[destinationIndex];
-            Array.ConstrainedCopy(VL, num6, this.value, 0, destinationIndex);
+            checkLength(this.length, offset, VL.Length);
+            int count = (int)this.length;
+            this.value = new byte[count];
+            Array.ConstrainedCopy(VL, offset, this.value, 0, count);
         }
         this.calcSize();
         return true;
@@ -1652,73 +1652,73 @@ internal partial class asn1 : IDisposable
     /// </summary>
     public byte[] getByte()
     {
-        int num;
-        byte[] buffer;
+        int n;
+        byte[] encoded;
         // Short form holds any length up to 127 in one byte, so the encoding is tag, length,
         // content. Five content bytes give seven in total.
         if (this.length < 0x80L)
         {
-            int buffSize = (int)(this.length + 2L);
-            this.buffSize = buffSize;
-            buffer = new byte[buffSize];
-            buffer[0] = this.tag;
-            buffer[1] = (byte)this.length;
-            for (num = 0; num < this.length; num++)
+            int size = (int)(this.length + 2L);
+            this.buffSize = size;
+            encoded = new byte[size];
+            encoded[0] = this.tag;
+            encoded[1] = (byte)this.length;
+            for (n = 0; n < this.length; n++)
             {
-                buffer[num + 2] = this.value[num];
+                encoded[n + 2] = this.value[n];
             }
         }
         else if (this.length == 0L)
         {
             this.buffSize = 2;
-            buffer = new byte[2];
-            buffer[0] = this.tag;
-            buffer[1] = 0;
+            encoded = new byte[2];
+            encoded[0] = this.tag;
+            encoded[1] = 0;
         }
         else
         {
-            int num5;
-            num = (int)this.length;
-            // num3 counts the length bytes by dividing by 256 until the value is below 256. For a
-            // length of 300, one division leaves 1, so num3 is 2.
-            int num3 = 1;
-            if (num >= 0x100)
+            int left;
+            n = (int)this.length;
+            // octets counts the length bytes by dividing by 256 until the value is below 256. For a
+            // length of 300, one division leaves 1, so octets is 2.
+            int octets = 1;
+            if (n >= 0x100)
             {
                 do
                 {
-                    num /= 0x100;
-                    num3++;
+                    n /= 0x100;
+                    octets++;
                 }
-                while (num >= 0x100);
+                while (n >= 0x100);
             }
-            // The total is the tag byte, the count byte, num3 length bytes and the content. A
+            // The total is the tag byte, the count byte, octets length bytes and the content. A
             // 300-byte value gives 1 + 1 + 2 + 300 = 304.
-            this.buffSize = (int)((num3 + this.length) + 2L);
-            buffer = new byte[this.buffSize];
-            buffer[0] = this.tag;
+            this.buffSize = (int)((octets + this.length) + 2L);
+            encoded = new byte[this.buffSize];
+            encoded[0] = this.tag;
             // Long form sets the high bit and puts the count of length bytes in the low seven
             // bits, so a length of 300 gets 0x82.
-            buffer[1] = (byte)(((byte)num3) | 0x80);
-            int index = 2;
-            if (0 < num3)
+            encoded[1] = (byte)(((byte)octets) | 0x80);
+            int to = 2;
+            if (0 < octets)
             {
                 // Length bytes are written most significant first. For 300 the shifts are 8 and
                 // then 0, which gives 01 2C.
-                int num4 = (num3 * 8) - 8;
-                for (num5 = num3; num5 > 0; num5--)
+                int shift = (octets * 8) - 8;
+                for (left = octets; left > 0; left--)
                 {
-                    buffer[index] = (byte)(this.length >> (num4));
-                    index++;
-                    num4 -= 8;
+                    encoded[to] = (byte)(this.length >> (shift));
+                    to++;
+                    shift -= 8;
                 }
             }
-            for (num = 0; num < this.length; num++)
+            for (n = 0; n < this.length; n++)
             {
-                buffer[index] = this.value[num];
-                index++;
+                encoded[to] = this.value[n];
+                to++;
             }
         }
-        return buffer;
+        return encoded;
     }
 
     /// <summary>
@@ -1739,20 +1739,20 @@ internal partial class asn1 : IDisposable
         }
         else
         {
-            // For a length of 200 no division happens and num2 stays 1. The size is then 1 + 200 +
+            // For a length of 200 no division happens and octets stays 1. The size is then 1 + 200 +
             // 2 = 203, with header bytes tag, 0x81, 0xC8.
-            int num = (int)length;
-            int num2 = 1;
-            if (num >= 0x100)
+            int rest = (int)length;
+            int octets = 1;
+            if (rest >= 0x100)
             {
                 do
                 {
-                    num /= 0x100;
-                    num2++;
+                    rest /= 0x100;
+                    octets++;
                 }
-                while (num >= 0x100);
+                while (rest >= 0x100);
             }
-            this.buffSize = (int)((num2 + length) + 2L);
+            this.buffSize = (int)((octets + length) + 2L);
         }
     }
 
