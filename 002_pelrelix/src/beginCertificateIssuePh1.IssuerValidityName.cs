@@ -3,7 +3,6 @@ using System.Collections; //コレクションクラス
 using System.Diagnostics; //トレース
 using System.Text; //StringBuilderクラス
 using System.IO; //ストリーム
-using System.Collections; //コレクションクラス
 using System.Reflection; //リフレクションクラス
 
 using System.Security.Cryptography; //RSA暗号
