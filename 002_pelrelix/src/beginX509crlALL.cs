@@ -307,25 +307,19 @@ internal class beginX509crlALL : IDisposable
 		asn1 crlExtensions = new asn1();
 		asn1 crlNumberExtension = new asn1();
 		// Version value 1 encodes a v2 list, which the extensions below require.
-		version.setInteger((long)1);
+		version.setInteger(1);
 		this.makeSignatureAlgorithm(Ikey, signatureAlgorithm);
 		byte[] subject = fds.getSubject(issuerNumber);
 		issuer.setChar(subject);
-		DateTime value = DateTime.Now;
 		// The local clock is taken as nine hours ahead of UTC. Subtracting nine hours gives the
 		// UTC time that setUTCTime writes.
-		DateTime dateTime = value.AddHours(-9);
-		value = dateTime;
-		thisUpdate.setUTCTime(dateTime);
-		value = Convert.ToDateTime("2049/12/31 00:00:00");
-		DateTime dateTime1 = value.AddHours(-9);
-		value = dateTime1;
-		nextUpdate.setUTCTime(dateTime1);
+		thisUpdate.setUTCTime(DateTime.Now.AddHours(-9));
+		nextUpdate.setUTCTime(Convert.ToDateTime("2049/12/31 00:00:00").AddHours(-9));
 		this.makeSubject(revokedCertificates);
-		byte[] array = fds.getArray(issuerNumber, "sk");
-		if (array != null && array.Length > 0)
+		byte[] subjectKeyIdentifier = fds.getArray(issuerNumber, "sk");
+		if (subjectKeyIdentifier != null && subjectKeyIdentifier.Length > 0)
 		{
-			keyIdentifier.setCS80(array);
+			keyIdentifier.setCS80(subjectKeyIdentifier);
 		}
 		else
 		{
@@ -346,7 +340,7 @@ internal class beginX509crlALL : IDisposable
 		}
 		long serialNumber = fds.getInt64(issuerNumber, "sm");
 		// A missing or non-positive stored serial falls back to the authority's own record number.
-		if (serialNumber <= (long)0)
+		if (serialNumber <= 0)
 		{
 			serialNumber = issuerNumber;
 		}
@@ -358,8 +352,8 @@ internal class beginX509crlALL : IDisposable
 		byte[] serialBytes = new byte[length];
 		for (int i = length - 1; i >= 0; i = i + -1)
 		{
-			serialBytes[i] = (byte)(serialNumber % (long)256);
-			serialNumber = serialNumber / (long)256;
+			serialBytes[i] = (byte)(serialNumber % 256);
+			serialNumber = serialNumber / 256;
 		}
 		authorityCertSerial.setCS82(serialBytes);
 		asn1 authorityKeyOid = new asn1();
@@ -392,7 +386,7 @@ internal class beginX509crlALL : IDisposable
 		asn1 crlNumberValue = new asn1();
 		asn1 crlNumberOid = new asn1();
 		asn1 crlNumberCritical = new asn1();
-		crlNumber.setInteger((long)21000101000000);
+		crlNumber.setInteger(21000101000000);
 		crlNumberValue.setOctetString(crlNumber.getByte());
 		crlNumberOid.setOID("2.5.29.20");
 		// The CRL number extension is marked critical.
@@ -532,7 +526,7 @@ internal class beginX509crlALL : IDisposable
 			{
 				// Sized for every serial, but only the first count slots are filled and read.
 				asn1[] entries = new asn1[length];
-				count = (long)0;
+				count = 0;
 				for (long i = 0; i < serialNumberList.Length; i++)
 				{
 					// An exception for one certificate, such as an unparsable "na" date, drops
@@ -560,14 +554,13 @@ internal class beginX509crlALL : IDisposable
 									asn1 userCertificate = new asn1();
 									userCertificate.setInteger(serialNumberList[(int)i]);
 									asn1 revocationDate = new asn1();
-									DateTime value = DateTime.Now;
-									revocationDate.setUTCTime(value);
+									revocationDate.setUTCTime(DateTime.Now);
 									asn1 reasonCode = new asn1();
 									asn1 reasonValue = new asn1();
 									asn1 reasonOid = new asn1();
 									asn1 reasonExtension = new asn1();
 									asn1 entryExtensions = new asn1();
-									reasonCode.setEnumerated((long)3);
+									reasonCode.setEnumerated(3);
 									reasonValue.setOctetString(reasonCode.getByte());
 									reasonOid.setOID("2.5.29.21");
 									reasonExtension.setSequence(reasonOid, reasonValue);
@@ -601,7 +594,7 @@ internal class beginX509crlALL : IDisposable
 									{
 										userCertificate.Dispose();
 									}
-									count = count + (long)1;
+									count = count + 1;
 								}
 							}
 						}
@@ -612,17 +605,17 @@ internal class beginX509crlALL : IDisposable
 				}
 				if (count != 0)
 				{
-					long totalSize = (long)0;
-					long sizeIndex = (long)0;
-					if ((long)0 < count)
+					long totalSize = 0;
+					long sizeIndex = 0;
+					if (0 < count)
 					{
 						do
 						{
 							totalSize = totalSize + entries[(int)sizeIndex].getSize();
-							sizeIndex = sizeIndex + (long)1;
+							sizeIndex = sizeIndex + 1;
 						}
 						while (sizeIndex < count);
-						if (totalSize <= (long)0)
+						if (totalSize <= 0)
 						{
 							Module1.infoMessage("作成する失効リストには、失効すべき証明書がありません。");
 							flag = true;
@@ -632,14 +625,14 @@ internal class beginX509crlALL : IDisposable
 						// totalSize is their summed length, so each copy starts right after the
 						// previous one.
 						byte[] entryBytes = new byte[totalSize];
-						long offset = (long)0;
-						long copyIndex = (long)0;
+						long offset = 0;
+						long copyIndex = 0;
 						do
 						{
 							int entryIndex = (int)copyIndex;
 							Array.ConstrainedCopy(entries[entryIndex].getByte(), 0, entryBytes, (int)offset, (int)entries[entryIndex].getSize());
 							offset = offset + entries[entryIndex].getSize();
-							copyIndex = copyIndex + (long)1;
+							copyIndex = copyIndex + 1;
 						}
 						while (copyIndex < count);
 						retChild.setSequence(entryBytes);
