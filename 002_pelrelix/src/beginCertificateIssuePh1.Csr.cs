@@ -39,20 +39,6 @@ using System.IO;
 							using (sr) {
 							}
 							imCsr.stackElementString ("csr", xds.getElement ());
-						} catch (DirectoryNotFoundException e) {
-							if (rtn<1276) {
-								rtn = 1276;
-							}
-							Module1.errorMessage (1276, "csrタグの子要素にはファイル名を指定してください。");
-							Module1.errorMessage2 (xds.getElement () + "は無効です。");
-							Module1.errorMessage2(e.Message);
-						} catch (FileNotFoundException e) {
-							if (rtn<1276) {
-								rtn = 1276;
-							}
-							Module1.errorMessage (1276, "csrタグの子要素にはファイル名を指定してください。");
-							Module1.errorMessage2 (xds.getElement () + "は無効です。");
-							Module1.errorMessage2(e.Message);
 						} catch (Exception e) when (e is IOException || e is UnauthorizedAccessException) {
 							if (rtn<1276) {
 								rtn = 1276;

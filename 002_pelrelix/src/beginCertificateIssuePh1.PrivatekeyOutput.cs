@@ -172,34 +172,12 @@ internal partial class beginCertificateIssuePh1 : IDisposable
                         // reported but never stored.
                         this.imKey.stackElementString("subjectPrivatekey", this.xds.getElement());
                     }
-                    catch (DirectoryNotFoundException errorDir)
-                    {
-                        // Directory check
-                        Check = Math.Max(Check, 3556);
-                        Module1.errorMessage(3556, "subjectPrivatekeyタグの子要素にはファイル名を指定してください。");
-                        Module1.errorMessage2(this.xds.getElement() + "は無効です。");
-                        Module1.errorMessage2(errorDir.Message);
-                    }
-                    catch (FileNotFoundException errorFile)
+                    catch (Exception errorFile) when (errorFile is IOException || errorFile is UnauthorizedAccessException)
                     {
                         Check = Math.Max(Check, 3556);
                         Module1.errorMessage(3556, "subjectPrivatekeyタグの子要素にはファイル名を指定してください。");
                         Module1.errorMessage2(this.xds.getElement() + "は無効です。");
                         Module1.errorMessage2(errorFile.Message);
-                    }
-                    catch (UnauthorizedAccessException errorAccess)
-                    {
-                        Check = Math.Max(Check, 3556);
-                        Module1.errorMessage(3556, "subjectPrivatekeyタグの子要素にはファイル名を指定してください。");
-                        Module1.errorMessage2(this.xds.getElement() + "は無効です。");
-                        Module1.errorMessage2(errorAccess.Message);
-                    }
-                    catch (IOException errorIO)
-                    {
-                        Check = Math.Max(Check, 3556);
-                        Module1.errorMessage(3556, "subjectPrivatekeyタグの子要素にはファイル名を指定してください。");
-                        Module1.errorMessage2(this.xds.getElement() + "は無効です。");
-                        Module1.errorMessage2(errorIO.Message);
                     }
                     // The counter advances whether or not the file opened. A bad path therefore
                     // still counts as a given value, and the closing check does not add 3555 on

@@ -98,26 +98,12 @@ class tagOriginal : IDisposable
                         fs = null;
                         ID.stackElementString(tagName, XD.getElement());
                     }
-                    catch (DirectoryNotFoundException er1)
+                    catch (Exception er)
                     {
                         errorCode = System.Math.Max(errorCode, 3706);
                         Module1.errorMessage(3706, tagName + "タグの子要素にはファイル名を指定してください。");
                         Module1.errorMessage2(XD.getElement() + "は無効です。");
-                        Module1.errorMessage2(er1.Message);
-                    }
-                    catch (System.IO.FileNotFoundException er2)
-                    {
-                        errorCode = System.Math.Max(errorCode, 3706);
-                        Module1.errorMessage(3706, tagName + "タグの子要素にはファイル名を指定してください。");
-                        Module1.errorMessage2(XD.getElement() + "は無効です。");
-                        Module1.errorMessage2(er2.Message);
-                    }
-                    catch (Exception er3)
-                    {
-                        errorCode = System.Math.Max(errorCode, 3706);
-                        Module1.errorMessage(3706, tagName + "タグの子要素にはファイル名を指定してください。");
-                        Module1.errorMessage2(XD.getElement() + "は無効です。");
-                        Module1.errorMessage2(er3.Message);
+                        Module1.errorMessage2(er.Message);
                     }
                     // A file element takes one value. A second one is reported as 1702 even though
                     // it has already been recorded.
