@@ -19,6 +19,7 @@ Public Class ASN1analyze
     Private Const ASN1_IA5 As Byte = &H16 ' IA5 文字列 
     Private Const ASN1_BMP As Byte = &H1E
     Private Const ASN1_UTC As Byte = &H17
+    Private Const ASN1_GEN As Byte = &H18
     Private Const ASN1_SEQ As Byte = &H30
     Private Const ASN1_SET As Byte = &H31
     Private Const ASN1_CHO As Byte = &H80
@@ -91,6 +92,7 @@ Public Class ASN1analyze
             (BinTemp(0) = ASN1_IA5) Or _
             (BinTemp(0) = ASN1_BMP) Or _
             (BinTemp(0) = ASN1_UTC) Or _
+            (BinTemp(0) = ASN1_GEN) Or _
             (BinTemp(0) = ASN1_SEQ) Or _
             (BinTemp(0) = ASN1_SET) Or _
             (BinTemp(0) = (ASN1_CHO Or 0)) Or _
@@ -123,7 +125,7 @@ Public Class ASN1analyze
                     If (BinTemp(wDataEnd) = 0) And (BinTemp(wDataEnd + 1) = 0) Then
                         wDataStart = 2
                         wField = wDataEnd - wDataStart
-                        wTotal = 2 + wField
+                        wTotal = 2 + wField + 2
                         Exit For
                     End If
                 Next
@@ -238,13 +240,15 @@ Public Class ASN1analyze
     End Function
 
     ''' <summary>
-    ''' All bytes 0 to 127 are decoded as ASCII; any higher byte switches to UTF-8. Returns Nothing
+    ''' BMP strings are decoded as UTF-16 big-endian. Otherwise all bytes 0 to 127 are decoded as
+    ''' ASCII; any higher byte switches to UTF-8. Returns Nothing
     ''' if decoding throws.
     ''' </summary>
     Public Function GetText() As String
         Dim ReturnValue As String = ""
         Dim phFlag As Boolean = True
         Dim TextCode As UInt16
+        If MyData Is Nothing Then Return ReturnValue
         For i As Long = 0 To (MyData.Length - 1)
             TextCode = Convert.ToUInt16(MyData(i))
             If TextCode > 127 Then
@@ -252,7 +256,13 @@ Public Class ASN1analyze
                 Exit For
             End If
         Next
-        If phFlag Then
+        If MyType = ASN1_BMP Then
+            Try
+                ReturnValue = Text.Encoding.BigEndianUnicode.GetString(MyData)
+            Catch ex As Exception
+                ReturnValue = Nothing
+            End Try
+        ElseIf phFlag Then
             Try
                 Dim r1 As New Text.ASCIIEncoding
                 ReturnValue = r1.GetString(MyData)
@@ -308,7 +318,7 @@ Public Class ASN1analyze
             Dim strDate As String
 
             If wArg.Length = 13 Then
-                strDate = ("20" & String.Format("{0}/{1}/{2} {3}:{4}:{5}", wArg.Substring(0, 2), wArg.Substring(2, 2), wArg.Substring(4, 2), wArg.Substring(6, 2), wArg.Substring(8, 2), wArg.Substring(10, 2)))
+                strDate = (If(CInt(wArg.Substring(0, 2)) >= 50, "19", "20") & String.Format("{0}/{1}/{2} {3}:{4}:{5}", wArg.Substring(0, 2), wArg.Substring(2, 2), wArg.Substring(4, 2), wArg.Substring(6, 2), wArg.Substring(8, 2), wArg.Substring(10, 2)))
             Else
                 strDate = String.Format("{0}/{1}/{2} {3}:{4}:{5}", wArg.Substring(0, 4), wArg.Substring(4, 2), wArg.Substring(6, 2), wArg.Substring(8, 2), wArg.Substring(10, 2), wArg.Substring(12, 2))
             End If
