@@ -413,6 +413,7 @@ Public Class BaseInfoData
             Catch excpt As Exception
                 System.Diagnostics.Debug.WriteLine("基本情報ファイルの書き込みに失敗しました。")
                 System.Diagnostics.Debug.WriteLine(excpt.Message)
+                Throw
             End Try
         Else
             System.Diagnostics.Debug.WriteLine("エラーのため処理を中止しました。")
