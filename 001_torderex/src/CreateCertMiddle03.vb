@@ -244,7 +244,7 @@ Public Class CreateCertMiddle03
             ' The certificate exists but is not yet registered. If staging throws, the worker ends
             ' with this -2 still set, and the completion handler reports it.
             RetCode = -2
-            LabelCreateEnd.ForeColor = SystemColors.ControlText
+            Me.Invoke(New MethodInvoker(Sub() LabelCreateEnd.ForeColor = SystemColors.ControlText))
 
 
             '------------------------------------------------------------------------------------------
@@ -324,8 +324,10 @@ Public Class CreateCertMiddle03
             ' write is skipped.
             If BreakFlag = False Then
                 RGdata.WriteStack()
-                LabelRegistEnd.ForeColor = SystemColors.ControlText
-                LabelAllEnd.ForeColor = SystemColors.ControlText
+                Me.Invoke(New MethodInvoker(Sub()
+                                                LabelRegistEnd.ForeColor = SystemColors.ControlText
+                                                LabelAllEnd.ForeColor = SystemColors.ControlText
+                                            End Sub))
                 CheckOk = True
                 RetCode = 0
                 ' This keeps the finished labels visible for a second, because the completion
@@ -342,8 +344,10 @@ Public Class CreateCertMiddle03
 
         Else
             ' On any failure or cancel before registration, LabelAllEnd stays hidden.
-            LabelRegistEnd.Text = "… 失敗しました"
-            LabelRegistEnd.ForeColor = SystemColors.ControlText
+            Me.Invoke(New MethodInvoker(Sub()
+                                            LabelRegistEnd.Text = "… 失敗しました"
+                                            LabelRegistEnd.ForeColor = SystemColors.ControlText
+                                        End Sub))
         End If
 
     End Sub
@@ -354,12 +358,19 @@ Public Class CreateCertMiddle03
 
         Debug.WriteLine("debug バックグラウンド処理の終了値 [" & RetCode.ToString() & "]")
 
+        If e.Error IsNot Nothing Then
+            Call LOGdata.Logout(e.Error.ToString())
+        End If
+
         ' 0（成功）以外はエラー
         If Not (RetCode = 0) Then
 
             ' エラーメッセージを表示する
             messageBoxMessage = "中間認証局の構築が失敗しました。"
             messageBoxMessage &= "エラーコード：" & RetCode.ToString()
+            If e.Error IsNot Nothing Then
+                messageBoxMessage &= vbCrLf & e.Error.Message
+            End If
 
             MessageBox.Show(messageBoxMessage, _
                               "構築の失敗", _
