@@ -235,7 +235,7 @@ Public Class CreateCertServer03
         ' RunWorkerCompleted as a failure.
         If RetCode = 0 Then
             RetCode = -2
-            LabelCreateEnd.ForeColor = SystemColors.ControlText
+            Me.Invoke(New MethodInvoker(Sub() LabelCreateEnd.ForeColor = SystemColors.ControlText))
 
             ' 証明書の登録処理を実行する
             RGdata.StackString("vs", "v3")
@@ -316,8 +316,10 @@ Public Class CreateCertServer03
                 ' 処理を開始する場合
                 RGdata.WriteStack()
 
-                LabelRegistEnd.ForeColor = SystemColors.ControlText
-                LabelAllEnd.ForeColor = SystemColors.ControlText
+                Me.Invoke(New MethodInvoker(Sub()
+                                                LabelRegistEnd.ForeColor = SystemColors.ControlText
+                                                LabelAllEnd.ForeColor = SystemColors.ControlText
+                                            End Sub))
                 CheckOk = True
                 ' CheckOk True and RetCode 0 together mean the certificate was both issued and
                 ' registered.
@@ -335,8 +337,10 @@ Public Class CreateCertServer03
         Else
             ' This is reached when issuing failed or was cancelled; nothing is stacked in this
             ' case.
-            LabelRegistEnd.Text = "… 失敗しました"
-            LabelRegistEnd.ForeColor = SystemColors.ControlText
+            Me.Invoke(New MethodInvoker(Sub()
+                                            LabelRegistEnd.Text = "… 失敗しました"
+                                            LabelRegistEnd.ForeColor = SystemColors.ControlText
+                                        End Sub))
         End If
     End Sub
 
