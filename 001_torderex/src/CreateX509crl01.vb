@@ -150,7 +150,7 @@ Public Class CreateX509crl01
                 Dim A As DateTime
                 A = DateTimePickerThisUpdate.Value
                 B = A.ToLocalTime.AddYears(1)
-                Dim Result As New DateTime(B.Year, 10, 1, 0, 0, 0)
+                Dim Result As New DateTime(If(B.Month < 10, B.Year - 1, B.Year), 10, 1, 0, 0, 0)
                 TextBoxNextUpdate.Text = Result.ToString("yyyy/MM/dd 00:00:00")
             ElseIf String.Equals(BIdata.CrlCycle, "Half") Then
                 Dim B As DateTime
