@@ -47,9 +47,16 @@ Public Class CsrAnalyze
 
         ' Only the first byte is read, to choose the format: &H30 (SEQUENCE) means binary DER and
         ' "-" means PEM text.
-        Dim rd As New BinaryReader(File.Open(Filename, FileMode.Open))
-        t = rd.ReadByte
-        rd.Close()
+        Try
+            Using rd As New BinaryReader(File.Open(Filename, FileMode.Open))
+                t = rd.ReadByte
+            End Using
+        Catch ex As Exception
+            ErrorMessage = "CSRファイルの読み込みに失敗しました。"
+            Debug.WriteLine(ErrorMessage)
+            ReturnCode = -3
+            Exit Sub
+        End Try
         Select Case t
             Case ASN1_SEQ
                 'そのまま
