@@ -12,6 +12,7 @@ Partial Public Class Form1
         Dim form02 As New CreateCertMiddle02            '入力確認画面（CONFIRM）
         Dim form03 As CreateCertMiddle03                '実行画面（EXECUTE）
         Dim form04 As CreateCertMiddle04                '終了画面（END）
+        Try
 
         '入力画面で『キャンセル』ボタンが押されるまで処理を繰り返す
         'form01の変数 RGdata を形成する
@@ -224,6 +225,12 @@ Partial Public Class Form1
                 Exit Sub
             End If
         End If
+        Finally
+            form01.Dispose()
+            form02.Dispose()
+            If form03 IsNot Nothing Then form03.Dispose()
+            If form04 IsNot Nothing Then form04.Dispose()
+        End Try
     End Sub
 
     ''' <summary>
@@ -238,6 +245,7 @@ Partial Public Class Form1
         '省略する
         Dim form03 As ImportCertMiddle03                '実行画面（EXECUTE）
         Dim form04 As CreateCertMiddle04                '終了画面（END）
+        Try
 
         form01.Location = Me.Location               '表示位置
         form01.RGdata = RGdata                      'レジストリデータを形成する
@@ -381,6 +389,11 @@ Partial Public Class Form1
                 Exit Sub
             End If
         End If
+        Finally
+            form01.Dispose()
+            If form03 IsNot Nothing Then form03.Dispose()
+            If form04 IsNot Nothing Then form04.Dispose()
+        End Try
     End Sub
 
     ''' <summary>
@@ -395,6 +408,7 @@ Partial Public Class Form1
         Dim form03 As CreateCertUser03                  '実行画面（EXECUTE）
         Dim form04 As CreateCertUser04                  '終了画面（END）
         Dim pwlen As Integer
+        Try
 
         '入力画面で『キャンセル』ボタンが押されるまで処理を繰り返す
         'form01の変数 RGdata を形成する
@@ -652,6 +666,12 @@ Partial Public Class Form1
                 Exit Sub
             End If
         End If
+        Finally
+            form01.Dispose()
+            form02.Dispose()
+            If form03 IsNot Nothing Then form03.Dispose()
+            If form04 IsNot Nothing Then form04.Dispose()
+        End Try
     End Sub
 
     ''' <summary>
