@@ -203,7 +203,7 @@ Public Class ImportCertMiddle03
             RetCode = -2
 
 
-            LabelCreateEnd.ForeColor = System.Drawing.SystemColors.ControlText
+            Me.Invoke(New MethodInvoker(Sub() LabelCreateEnd.ForeColor = System.Drawing.SystemColors.ControlText))
             RGdata.StackString("vs", "v3")
 
             RGdata.StackLong("sn", SerialNumber)
@@ -299,8 +299,10 @@ Public Class ImportCertMiddle03
             ''DB登録
                 RGdata.WriteStack()
 
-                LabelRegistEnd.ForeColor = System.Drawing.SystemColors.ControlText
-                LabelAllEnd.ForeColor = System.Drawing.SystemColors.ControlText
+                Me.Invoke(New MethodInvoker(Sub()
+                                                LabelRegistEnd.ForeColor = System.Drawing.SystemColors.ControlText
+                                                LabelAllEnd.ForeColor = System.Drawing.SystemColors.ControlText
+                                            End Sub))
 
                 CheckOk = True
                 RetCode = 0
@@ -318,8 +320,10 @@ Public Class ImportCertMiddle03
             End If
         Else
             ' This branch covers both tool failure and cancel (-3).
-            LabelRegistEnd.Text = "… 失敗しました"
-            LabelRegistEnd.ForeColor = System.Drawing.SystemColors.ControlText
+            Me.Invoke(New MethodInvoker(Sub()
+                                            LabelRegistEnd.Text = "… 失敗しました"
+                                            LabelRegistEnd.ForeColor = System.Drawing.SystemColors.ControlText
+                                        End Sub))
 
 
         End If
