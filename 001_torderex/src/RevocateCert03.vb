@@ -140,8 +140,10 @@ Public Class RevocateCert03
                 'エラー以外の場合
             Else
                 ' Besides 0, only 43042 lets the loop go on to recording.
-                LabelRegistEnd.Text = "… 失敗しました"
-                LabelRegistEnd.ForeColor = System.Drawing.SystemColors.ControlText
+                Me.Invoke(New MethodInvoker(Sub()
+                                                LabelRegistEnd.Text = "… 失敗しました"
+                                                LabelRegistEnd.ForeColor = System.Drawing.SystemColors.ControlText
+                                            End Sub))
                 Exit For
             End If
 
@@ -149,7 +151,7 @@ Public Class RevocateCert03
             RetCode = -2
             ' If SetRevocate or WriteStack throws, RetCode stays -2 and is reported, since the
             ' completed handler ignores e.Error.
-            LabelCreateEnd.ForeColor = System.Drawing.SystemColors.ControlText
+            Me.Invoke(New MethodInvoker(Sub() LabelCreateEnd.ForeColor = System.Drawing.SystemColors.ControlText))
 
             ' 証明書の軌跡へ記録する
             RGdata.SetRevocate(CLng(SerialNumber.Item(i)), ReasonCode, RevocateDate)
@@ -160,8 +162,10 @@ Public Class RevocateCert03
                 ' The tool already returned 0 or 43042 for this serial, so a cancel here skips
                 ' only the write.
                 RGdata.WriteStack()
-                LabelRegistEnd.ForeColor = System.Drawing.SystemColors.ControlText
-                LabelAllEnd.ForeColor = System.Drawing.SystemColors.ControlText
+                Me.Invoke(New MethodInvoker(Sub()
+                                                LabelRegistEnd.ForeColor = System.Drawing.SystemColors.ControlText
+                                                LabelAllEnd.ForeColor = System.Drawing.SystemColors.ControlText
+                                            End Sub))
                 CheckOk = True
                 ' Leaves 0 after a full run; the next serial resets it to -1.
                 RetCode = 0
