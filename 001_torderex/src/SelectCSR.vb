@@ -94,7 +94,7 @@ Public Class SelectCSR
 
     Private Sub ButtonCSR_Click(sender As System.Object, e As System.EventArgs) Handles ButtonCSR.Click
         ' FilterIndex is 1-based, so 1 preselects the *.csr entry.
-        Dim ofd As New OpenFileDialog()
+        Using ofd As New OpenFileDialog()
         '[ファイルの種類]に表示される選択肢を指定する
         ofd.Filter = "CSR files (*.csr)|*.csr|" & _
             "All files (*.*)|*.*"
@@ -322,6 +322,7 @@ Public Class SelectCSR
                 MessageBox.Show(analyze.ErrorMessage, "入力値エラー", MessageBoxButtons.OK, MessageBoxIcon.Hand)
             End If
         End If
+        End Using
 
     End Sub
 
