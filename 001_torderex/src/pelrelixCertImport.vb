@@ -65,8 +65,8 @@ Public Class pelrelixCertImport
         'PKIコマンドを実行する
         If (result = 0) Then
             Dim exitCode As String
+            Dim p As Process = Nothing
             Try
-                Dim p As Process
                 Dim timeout As Integer = 600000  ' タイムアウト設定 10分(600,000 ミリ秒)
                 Dim cmd As String = String.Format("{0}{1}", PelrelixExecDirectory, PelrelixExecName)
                 ' Quoted so a path containing spaces arrives as one argument.
@@ -78,7 +78,7 @@ Public Class pelrelixCertImport
                     If (exitCode = 0) Then
                         Debug.WriteLine("証明書を発行しました。")
                         result = 0
-                        ' The request file is removed only on success and stays after failure or
+                        ' The request file is removed here on success, and in Finally after failure or
                         ' timeout.
                         File.Delete(pelrelix)
                     Else
@@ -90,6 +90,8 @@ Public Class pelrelixCertImport
                 Else
                     ' タイムアウト発生。
                     Debug.WriteLine("証明書の発行でタイムアウトが発生しました。")
+                    p.Kill()
+                    p.WaitForExit()
                     result = 1  'タイムアウトは1で代用する
                 End If
             Catch ex As Exception
@@ -97,6 +99,13 @@ Public Class pelrelixCertImport
                 Debug.WriteLine("証明書の発行に失敗しました。")
                 Debug.WriteLine(ex.Message)
                 result = 1  '異常終了
+            Finally
+                If p IsNot Nothing Then p.Dispose()
+                Try
+                    File.Delete(pelrelix)
+                Catch ex As Exception
+                    Debug.WriteLine(ex.Message)
+                End Try
             End Try
         End If
 
