@@ -160,8 +160,8 @@ Public Class pelrelixCertIssue
         XmlData.Add("<beginCertificate action=""issue"">")
         XmlData.Add("  <certificate>")
         XmlData.Add("    <version>v3</version>")
-        ' All values are concatenated without escaping, so text containing "&" or "<" produces
-        ' a malformed request.
+        ' Values other than the organization, unit, e-mail, postal, street and common names are
+        ' concatenated without escaping, so text containing "&" or "<" produces a malformed request.
         XmlData.Add("    <serialNumber>" + SerialNumber.ToString() + "</serialNumber>")
         XmlData.Add("    <signatureAlgorithm>" + SignatureAlgorithm + "</signatureAlgorithm>")
         ' Issuer 0 means the certificate is self-signed; any other value is written as the
@@ -187,26 +187,26 @@ Public Class pelrelixCertIssue
         If String.IsNullOrEmpty(Locality) = False Then
             XmlData.Add("      <localityName>" + Locality + "</localityName>")
         End If
-        XmlData.Add("      <organizationName>" + Organization + "</organizationName>")
+        XmlData.Add("      <organizationName>" + System.Security.SecurityElement.Escape(Organization) + "</organizationName>")
         If String.IsNullOrEmpty(OrganizationUnit1) = False Then
-            XmlData.Add("      <organizationUnitName>" + OrganizationUnit1 + "</organizationUnitName>")
+            XmlData.Add("      <organizationUnitName>" + System.Security.SecurityElement.Escape(OrganizationUnit1) + "</organizationUnitName>")
         End If
         If String.IsNullOrEmpty(OrganizationUnit2) = False Then
-            XmlData.Add("      <organizationUnitName>" + OrganizationUnit2 + "</organizationUnitName>")
+            XmlData.Add("      <organizationUnitName>" + System.Security.SecurityElement.Escape(OrganizationUnit2) + "</organizationUnitName>")
         End If
         If String.IsNullOrEmpty(OrganizationUnit3) = False Then
-            XmlData.Add("      <organizationUnitName>" + OrganizationUnit3 + "</organizationUnitName>")
+            XmlData.Add("      <organizationUnitName>" + System.Security.SecurityElement.Escape(OrganizationUnit3) + "</organizationUnitName>")
         End If
         If String.IsNullOrEmpty(Email) = False Then
-            XmlData.Add("      <eMail>" + Email + "</eMail>")
+            XmlData.Add("      <eMail>" + System.Security.SecurityElement.Escape(Email) + "</eMail>")
         End If
         If String.IsNullOrEmpty(Postal) = False Then
-            XmlData.Add("      <postalCode>" + Postal + "</postalCode>")
+            XmlData.Add("      <postalCode>" + System.Security.SecurityElement.Escape(Postal) + "</postalCode>")
         End If
         If String.IsNullOrEmpty(Street) = False Then
-            XmlData.Add("      <streetAddress>" + Street + "</streetAddress>")
+            XmlData.Add("      <streetAddress>" + System.Security.SecurityElement.Escape(Street) + "</streetAddress>")
         End If
-        XmlData.Add("      <commonName>" + CommonName + "</commonName>")
+        XmlData.Add("      <commonName>" + System.Security.SecurityElement.Escape(CommonName) + "</commonName>")
         If String.IsNullOrEmpty(JIcountry) = False Then
             XmlData.Add("      <jurisdictionOfIncorporationCountryName>" + JIcountry + "</jurisdictionOfIncorporationCountryName>")
         End If
@@ -290,12 +290,12 @@ Public Class pelrelixCertIssue
             If idx < 0 Then
                 idx = ImageFilename.LastIndexOf("\")
                 If idx < 0 Then
-                    idx = 0
+                    idx = -1
                 End If
             End If
-            ' idx is 0 when the path has no separator, so the whole string is taken as the
+            ' idx is -1 when the path has no separator, so the whole string is taken as the
             ' file name.
-            Filename = ImageFilename.Substring(idx)
+            Filename = ImageFilename.Substring(idx + 1)
             Extend = "unknown"
             Dim Periodnum As Integer
             ' The extension is the text after the last period, upper-cased, so "photo.jpg"
@@ -475,6 +475,9 @@ Public Class pelrelixCertIssue
                 Else
                     Debug.WriteLine("証明書の発行でタイムアウトが発生しました。")
                     rc = 1
+                    prc.Kill()
+                    prc.WaitForExit()
+                    prc.Dispose()
 
                     File.Delete(XmlPath)
 
