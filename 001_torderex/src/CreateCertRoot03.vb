@@ -202,7 +202,7 @@ Public Class CreateCertRoot03
             ' The certificate exists but is not yet registered. If staging throws, the worker ends
             ' with this -2 still set, and the completion handler reports it.
             RetCode = -2
-            LabelCreateEnd.ForeColor = SystemColors.ControlText
+            Me.Invoke(New MethodInvoker(Sub() LabelCreateEnd.ForeColor = SystemColors.ControlText))
 
 
             '------------------------------------------------------------------------------------------
@@ -257,8 +257,10 @@ Public Class CreateCertRoot03
             ' write is skipped.
             If BreakFlag = False Then
                 RGdata.WriteStack()
-                LabelRegistEnd.ForeColor = SystemColors.ControlText
-                LabelAllEnd.ForeColor = SystemColors.ControlText
+                Me.Invoke(New MethodInvoker(Sub()
+                                                LabelRegistEnd.ForeColor = SystemColors.ControlText
+                                                LabelAllEnd.ForeColor = SystemColors.ControlText
+                                            End Sub))
                 CheckOk = True
                 RetCode = 0
                 ' This keeps the finished labels visible for a second, because the completion
@@ -275,8 +277,10 @@ Public Class CreateCertRoot03
 
         Else
             ' On any failure or cancel before registration, LabelAllEnd stays hidden.
-            LabelRegistEnd.Text = "… 失敗しました"
-            LabelRegistEnd.ForeColor = SystemColors.ControlText
+            Me.Invoke(New MethodInvoker(Sub()
+                                            LabelRegistEnd.Text = "… 失敗しました"
+                                            LabelRegistEnd.ForeColor = SystemColors.ControlText
+                                        End Sub))
         End If
 
     End Sub

@@ -130,7 +130,7 @@ Public Class CreateX509crl03
 
             ' 実行中処理の終了マーク
             RetCode = -2
-            LabelCreateEnd.ForeColor = System.Drawing.SystemColors.ControlText
+            Me.Invoke(New MethodInvoker(Sub() LabelCreateEnd.ForeColor = System.Drawing.SystemColors.ControlText))
 
             ' 失効リストの軌跡へ記録する
             RGdata.StackString("vs", "v2")
@@ -144,8 +144,10 @@ Public Class CreateX509crl03
             ' キャンセルボタン が押されていなかったとき 書き込み実行
             If BreakFlag = False Then
                 RGdata.WriteStack()
-                LabelRegistEnd.ForeColor = System.Drawing.SystemColors.ControlText
-                LabelAllEnd.ForeColor = System.Drawing.SystemColors.ControlText
+                Me.Invoke(New MethodInvoker(Sub()
+                                                LabelRegistEnd.ForeColor = System.Drawing.SystemColors.ControlText
+                                                LabelAllEnd.ForeColor = System.Drawing.SystemColors.ControlText
+                                            End Sub))
                 CheckOk = True
                 RetCode = 0
                 System.Threading.Thread.Sleep(1000)
@@ -157,8 +159,10 @@ Public Class CreateX509crl03
                 LOGdata.Logout("失効リストの登録がキャンセルされました。")
             End If
         Else
-            LabelRegistEnd.Text = "… 失敗しました"
-            LabelRegistEnd.ForeColor = System.Drawing.SystemColors.ControlText
+            Me.Invoke(New MethodInvoker(Sub()
+                                            LabelRegistEnd.Text = "… 失敗しました"
+                                            LabelRegistEnd.ForeColor = System.Drawing.SystemColors.ControlText
+                                        End Sub))
         End If
     End Sub
 
