@@ -291,12 +291,19 @@ Public Class CreateCertRoot03
 
         Debug.WriteLine("debug バックグラウンド処理の終了値 [" & RetCode.ToString() & "]")
 
+        If e.Error IsNot Nothing Then
+            Call LOGdata.Logout(e.Error.ToString())
+        End If
+
         ' 0（成功）以外はエラー
         If Not (RetCode = 0) Then
 
             ' エラーメッセージを表示する
             messageBoxMessage = "ルート認証局の構築が失敗しました。"
             messageBoxMessage &= "エラーコード：" & RetCode.ToString()
+            If e.Error IsNot Nothing Then
+                messageBoxMessage &= vbCrLf & e.Error.Message
+            End If
 
             MessageBox.Show(messageBoxMessage, _
                               "構築の失敗", _

@@ -346,10 +346,16 @@ Public Class CreateCertServer03
 
     Private Sub BackgroundWorker1_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorker1.RunWorkerCompleted
         Debug.WriteLine("debug バックグラウンド処理の終了値 [" & RetCode.ToString & "]")
+        If e.Error IsNot Nothing Then
+            Call LOGdata.Logout(e.Error.ToString())
+        End If
         ' The form always closes. The caller reads CheckOk and RetCode afterwards.
         If RetCode <> 0 Then
             Dim mst As String = "サーバー証明書の作成が失敗しました。"
             mst = mst & "エラーコード：" & RetCode.ToString
+            If e.Error IsNot Nothing Then
+                mst = mst & vbCrLf & e.Error.Message
+            End If
             MessageBox.Show(mst, "作成の失敗", MessageBoxButtons.OK, MessageBoxIcon.Error)
             CheckOk = False
         End If

@@ -171,10 +171,17 @@ Public Class CreateX509crl03
 
         Debug.WriteLine("debug バックグラウンド処理の終了値 [" & RetCode.ToString() & "]")
 
+        If e.Error IsNot Nothing Then
+            Call LOGdata.Logout(e.Error.ToString())
+        End If
+
         ' 終了値を回収する
         If RetCode <> 0 Then
             Dim msg As String = "失効リストの作成が失敗しました。"
             msg += "エラーコード：" & RetCode.ToString()
+            If e.Error IsNot Nothing Then
+                msg += vbCrLf & e.Error.Message
+            End If
             MessageBox.Show(msg, "作成の失敗", MessageBoxButtons.OK, MessageBoxIcon.Error)
             CheckOk = False
         End If

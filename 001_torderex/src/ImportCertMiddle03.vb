@@ -332,11 +332,18 @@ Public Class ImportCertMiddle03
     Private Sub BackgroundWorker1_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorker1.RunWorkerCompleted
         Debug.WriteLine("debug バックグラウンド処理の終了値 [" & RetCode.ToString & "]")
 
+        If e.Error IsNot Nothing Then
+            Call LOGdata.Logout(e.Error.ToString())
+        End If
+
         ' Any nonzero code, cancel included, shows the error box. The form then always closes.
         If RetCode <> 0 Then
             Dim msg As String
             msg = "認証局のインポートが失敗しました。"
             msg = msg & "エラーコード：" & RetCode.ToString
+            If e.Error IsNot Nothing Then
+                msg = msg & vbCrLf & e.Error.Message
+            End If
             MessageBox.Show(msg, "インポートの失敗", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
             CheckOk = False
         End If

@@ -149,8 +149,8 @@ Public Class RevocateCert03
 
             ' 実行中処理の終了マーク
             RetCode = -2
-            ' If SetRevocate or WriteStack throws, RetCode stays -2 and is reported, since the
-            ' completed handler ignores e.Error.
+            ' If SetRevocate or WriteStack throws, RetCode stays -2 and is reported with the
+            ' exception's message.
             Me.Invoke(New MethodInvoker(Sub() LabelCreateEnd.ForeColor = System.Drawing.SystemColors.ControlText))
 
             ' 証明書の軌跡へ記録する
@@ -195,12 +195,19 @@ Public Class RevocateCert03
         ' ログ出力
         Debug.WriteLine("debug バックグラウンド処理の終了値 [" & RetCode.ToString() & "]")
 
+        If e.Error IsNot Nothing Then
+            Call LOGdata.Logout(e.Error.ToString())
+        End If
+
         ' 終了値を回収する
         If RetCode <> 0 Then
             ' One message for the whole run: with three serials where the second fails, only its
             ' code shows, though the first was recorded.
             Dim msg As String = "証明書の失効が失敗しました。"
             msg += "エラーコード：" & RetCode.ToString()
+            If e.Error IsNot Nothing Then
+                msg += vbCrLf & e.Error.Message
+            End If
             MessageBox.Show(msg, "失効の失敗", MessageBoxButtons.OK, MessageBoxIcon.Error)
             ' 失敗した単独ダイアログ表示
             CheckOk = False
