@@ -133,15 +133,14 @@ Public Class CreateX509crl01
     '更新日の内容を変更したときの処理
     Private Sub DateTimePickerThisUpdate_ValueChanged(sender As System.Object, e As System.EventArgs) Handles DateTimePickerThisUpdate.ValueChanged
         If BIdata Is Nothing = False Then
-            ' Year4: one year after this update, moved to April 1 of that year. A this-update in
-            ' June of year Y gives April 1 of Y+1; one in February of Y also gives April 1 of Y+1,
-            ' more than a year later.
+            ' Year4: the first April 1 after this update. A this-update in June of year Y gives
+            ' April 1 of Y+1; one in February of Y gives April 1 of Y.
             If String.Equals(BIdata.CrlCycle, "Year4") Then
                 Dim B As DateTime
                 Dim A As DateTime
                 B = DateTimePickerThisUpdate.Value
                 A = B.ToLocalTime.AddYears(1)
-                Dim Result As New DateTime(A.Year, 4, 1, 0, 0, 0)
+                Dim Result As New DateTime(If(A.Month < 4, A.Year - 1, A.Year), 4, 1, 0, 0, 0)
                 ' In this format string "/" and ":" become the current culture's separators and
                 ' "00" is copied as is, so the time always reads as midnight.
                 TextBoxNextUpdate.Text = Result.ToString("yyyy/MM/dd 00:00:00")
