@@ -160,8 +160,7 @@ Public Class pelrelixCertIssue
         XmlData.Add("<beginCertificate action=""issue"">")
         XmlData.Add("  <certificate>")
         XmlData.Add("    <version>v3</version>")
-        ' Values other than the organization, unit, e-mail, postal, street and common names are
-        ' concatenated without escaping, so text containing "&" or "<" produces a malformed request.
+        ' Text values are escaped, so text containing "&" or "<" keeps the request well formed.
         XmlData.Add("    <serialNumber>" + SerialNumber.ToString() + "</serialNumber>")
         XmlData.Add("    <signatureAlgorithm>" + SignatureAlgorithm + "</signatureAlgorithm>")
         ' Issuer 0 means the certificate is self-signed; any other value is written as the
@@ -182,10 +181,10 @@ Public Class pelrelixCertIssue
         ' when Nothing; the other subject fields are left out when null or empty.
         XmlData.Add("      <countryName>" + Country + "</countryName>")
         If String.IsNullOrEmpty(StateOrProvince) = False Then
-            XmlData.Add("      <stateOrProvinceName>" + StateOrProvince + "</stateOrProvinceName>")
+            XmlData.Add("      <stateOrProvinceName>" + System.Security.SecurityElement.Escape(StateOrProvince) + "</stateOrProvinceName>")
         End If
         If String.IsNullOrEmpty(Locality) = False Then
-            XmlData.Add("      <localityName>" + Locality + "</localityName>")
+            XmlData.Add("      <localityName>" + System.Security.SecurityElement.Escape(Locality) + "</localityName>")
         End If
         XmlData.Add("      <organizationName>" + System.Security.SecurityElement.Escape(Organization) + "</organizationName>")
         If String.IsNullOrEmpty(OrganizationUnit1) = False Then
@@ -208,16 +207,16 @@ Public Class pelrelixCertIssue
         End If
         XmlData.Add("      <commonName>" + System.Security.SecurityElement.Escape(CommonName) + "</commonName>")
         If String.IsNullOrEmpty(JIcountry) = False Then
-            XmlData.Add("      <jurisdictionOfIncorporationCountryName>" + JIcountry + "</jurisdictionOfIncorporationCountryName>")
+            XmlData.Add("      <jurisdictionOfIncorporationCountryName>" + System.Security.SecurityElement.Escape(JIcountry) + "</jurisdictionOfIncorporationCountryName>")
         End If
         If String.IsNullOrEmpty(JIstateOrProvince) = False Then
-            XmlData.Add("      <jurisdictionOfIncorporationStateOrProvinceName>" + JIstateOrProvince + "</jurisdictionOfIncorporationStateOrProvinceName>")
+            XmlData.Add("      <jurisdictionOfIncorporationStateOrProvinceName>" + System.Security.SecurityElement.Escape(JIstateOrProvince) + "</jurisdictionOfIncorporationStateOrProvinceName>")
         End If
         If String.IsNullOrEmpty(JIlocality) = False Then
-            XmlData.Add("      <jurisdictionOfIncorporationLocalityName>" + JIlocality + "</jurisdictionOfIncorporationLocalityName>")
+            XmlData.Add("      <jurisdictionOfIncorporationLocalityName>" + System.Security.SecurityElement.Escape(JIlocality) + "</jurisdictionOfIncorporationLocalityName>")
         End If
         If String.IsNullOrEmpty(JInumber) = False Then
-            XmlData.Add("      <jurisdictionOfIncorporationNumber>" + JInumber + "</jurisdictionOfIncorporationNumber>")
+            XmlData.Add("      <jurisdictionOfIncorporationNumber>" + System.Security.SecurityElement.Escape(JInumber) + "</jurisdictionOfIncorporationNumber>")
         End If
         XmlData.Add("    </subject>")
         XmlData.Add("    <subjectPublickeyInfo />")
@@ -259,21 +258,21 @@ Public Class pelrelixCertIssue
             XmlData.Add("          <policyOID>" + PolicyOID + "</policyOID>")
 
             If Left(PolicyURI, 4) = "http" Then
-                XmlData.Add("          <CPSuri>" + PolicyURI + "</CPSuri>")
+                XmlData.Add("          <CPSuri>" + System.Security.SecurityElement.Escape(PolicyURI) + "</CPSuri>")
             Else
-                XmlData.Add("          <userNotice>" + PolicyURI + "</userNotice>")
+                XmlData.Add("          <userNotice>" + System.Security.SecurityElement.Escape(PolicyURI) + "</userNotice>")
             End If
             XmlData.Add("        </policyInfo>")
             XmlData.Add("      </certificatePolicies>")
         End If
         If String.IsNullOrEmpty(CrlDistribution) = False Then
             XmlData.Add("      <cRLDistributionPoints>")
-            XmlData.Add("        <distUrl>" + CrlDistribution + "</distUrl>")
+            XmlData.Add("        <distUrl>" + System.Security.SecurityElement.Escape(CrlDistribution) + "</distUrl>")
             XmlData.Add("      </cRLDistributionPoints>")
         End If
         If String.IsNullOrEmpty(AuthInfo) = False Then
             XmlData.Add("      <AuthorityInfoAccess>")
-            XmlData.Add("        <caIssuer>" + AuthInfo + "</caIssuer>")
+            XmlData.Add("        <caIssuer>" + System.Security.SecurityElement.Escape(AuthInfo) + "</caIssuer>")
             XmlData.Add("      </AuthorityInfoAccess>")
         End If
         If String.IsNullOrEmpty(ImageFilename) = False Then
@@ -312,7 +311,7 @@ Public Class pelrelixCertIssue
             XmlData.Add("            <sequence>")
             XmlData.Add("              <sequence>")
             XmlData.Add("                <oid>0.2.440.200280.100.100</oid>")
-            XmlData.Add("                <utf8String>" + Filename + "</utf8String>")
+            XmlData.Add("                <utf8String>" + System.Security.SecurityElement.Escape(Filename) + "</utf8String>")
             XmlData.Add("              </sequence>")
             XmlData.Add("              <sequence>")
             XmlData.Add("                <oid>0.2.440.200280.100.101</oid>")
@@ -323,7 +322,7 @@ Public Class pelrelixCertIssue
             XmlData.Add("                <bitString format=""file"">")
             ' The bit string takes the full original path, not the trimmed Filename, so the
             ' tool must be able to read that path.
-            XmlData.Add("                  0," + ImageFilename)
+            XmlData.Add("                  0," + System.Security.SecurityElement.Escape(ImageFilename))
             XmlData.Add("                </bitString>")
             XmlData.Add("              </sequence>")
             XmlData.Add("            </sequence>")
@@ -384,7 +383,7 @@ Public Class pelrelixCertIssue
 
         Else
             XmlData.Add("  <csr format=""file"">")
-            XmlData.Add("    " + CsrFilename)
+            XmlData.Add("    " + System.Security.SecurityElement.Escape(CsrFilename))
             XmlData.Add("  </csr>")
         End If
         ' Only 1 and 7 select an output option; every other value gives a plain output
@@ -398,11 +397,11 @@ Public Class pelrelixCertIssue
         End If
 
         ' The extension and file name are always written, as empty text when Nothing.
-        XmlData.Add("    <filename extend=""" + CertExtend + """>" + CertFilename + "</filename>")
+        XmlData.Add("    <filename extend=""" + CertExtend + """>" + System.Security.SecurityElement.Escape(CertFilename) + "</filename>")
 
         ' The password element is omitted when the password is null or empty.
         If String.IsNullOrEmpty(CertPassword) = False Then
-            XmlData.Add("    <password>" + CertPassword + "</password>")
+            XmlData.Add("    <password>" + System.Security.SecurityElement.Escape(CertPassword) + "</password>")
         End If
         XmlData.Add("  </output>")
         XmlData.Add("</beginCertificate>")
