@@ -141,6 +141,9 @@ Public Class pelrelixCertRevocate
                 Else
                     Debug.WriteLine("証明書の失効でタイムアウトが発生しました。")
                     rc = 1
+                    prc.Kill()
+                    prc.WaitForExit()
+                    prc.Dispose()
 
                     File.Delete(XmlPath)
 

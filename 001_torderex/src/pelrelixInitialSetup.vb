@@ -121,6 +121,9 @@ Public Class pelrelixInitialSetup
                 Else
                     Debug.WriteLine("発行局の初期化でタイムアウトが発生しました。")
                     rc = 1
+                    prc.Kill()
+                    prc.WaitForExit()
+                    prc.Dispose()
 
                     File.Delete(XmlPath)
 

@@ -139,6 +139,9 @@ Public Class pelrelixX509crl
                 Else
                     Debug.WriteLine("失効リストの発行でタイムアウトが発生しました。")
                     rc = 1
+                    prc.Kill()
+                    prc.WaitForExit()
+                    prc.Dispose()
 
                     File.Delete(XmlPath)
 
