@@ -140,7 +140,7 @@ Public Class CreateCertMiddle01
 
     'CSRを読み込む
     Private Sub ButtonCSR_Click(sender As System.Object, e As System.EventArgs) Handles ButtonCSR.Click
-        Dim form As New SelectCSR
+        Using form As New SelectCSR
         form.Location = Me.Location
         form.ShowDialog()
         If form.CheckOk = False Then
@@ -160,6 +160,7 @@ Public Class CreateCertMiddle01
 
         ' CSRの公開鍵を使うので, 鍵の作成は不要
         SetKeyControls()
+        End Using
     End Sub
 
     'CSRの指定を取り消す

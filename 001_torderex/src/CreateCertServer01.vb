@@ -138,7 +138,7 @@ Public Class CreateCertServer01
 
     'CSRを読み込む
     Private Sub ButtonCSR_Click(sender As System.Object, e As System.EventArgs) Handles ButtonCSR.Click
-        Dim form As New SelectCSR
+        Using form As New SelectCSR
         form.Location = Me.Location
         form.ShowDialog()
         If form.CheckOk = False Then
@@ -164,6 +164,7 @@ Public Class CreateCertServer01
 
         ' CSRの公開鍵を使うので, 鍵の作成と出力形式の指定は不要
         SetKeyControls()
+        End Using
     End Sub
 
     'CSRの指定を取り消す

@@ -137,7 +137,7 @@ Public Class CreateCertUser01
 
     'CSRを読み込む
     Private Sub ButtonCSR_Click(sender As System.Object, e As System.EventArgs) Handles ButtonCSR.Click
-        Dim form As New SelectCSR
+        Using form As New SelectCSR
         form.Location = Me.Location
         form.ShowDialog()
         If form.CheckOk = False Then
@@ -158,6 +158,7 @@ Public Class CreateCertUser01
 
         ' CSRの公開鍵を使うので, 鍵の作成とパスワードは不要
         SetKeyControls()
+        End Using
     End Sub
 
     'CSRの指定を取り消す
@@ -168,7 +169,7 @@ Public Class CreateCertUser01
 
     '画像を読み込む
     Private Sub ButtonPicture_Click(sender As System.Object, e As System.EventArgs) Handles ButtonPicture.Click
-        Dim form As New SelectPicture
+        Using form As New SelectPicture
         form.Location = Me.Location
         form.ShowDialog()
         If form.CheckOk = False Then
@@ -178,6 +179,7 @@ Public Class CreateCertUser01
         Debug.WriteLine("debug 画像が選択されました。")
         TextBoxPicture.Text = form.TextBoxFilename.Text
         ButtonPictureClear.Enabled = True
+        End Using
     End Sub
 
     '画像の指定を取り消す

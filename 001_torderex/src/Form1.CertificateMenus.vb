@@ -686,6 +686,7 @@ Partial Public Class Form1
         Dim form03 As CreateCertServer03                '実行画面（EXECUTE）
         Dim form04 As CreateCertServer04                '終了画面（END）
         Dim pwlen As Integer
+        Try
 
         '入力画面で『キャンセル』ボタンが押されるまで処理を繰り返す
         'form01の変数 RGdata を形成する
@@ -925,6 +926,12 @@ Partial Public Class Form1
                 Exit Sub
             End If
         End If
+        Finally
+            form01.Dispose()
+            form02.Dispose()
+            If form03 IsNot Nothing Then form03.Dispose()
+            If form04 IsNot Nothing Then form04.Dispose()
+        End Try
     End Sub
 
 End Class

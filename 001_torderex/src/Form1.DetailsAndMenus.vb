@@ -501,8 +501,8 @@ Partial Public Class Form1
     '
     Private Sub ルート認証局の構築BToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ルート認証局の構築BToolStripMenuItem.Click
 
-        Dim form01 As New CreateCertRoot01
-        Dim form02 As New CreateCertRoot02
+        Using form01 As New CreateCertRoot01
+        Using form02 As New CreateCertRoot02
         '
         Do
             '
@@ -538,7 +538,7 @@ Partial Public Class Form1
             ' Reached with form02.CheckOk False only when the input dialog was cancelled.
             Debug.WriteLine("debug 入力確認画面で〔実行〕が押されました。")
 
-            Dim form03 As New CreateCertRoot03
+            Using form03 As New CreateCertRoot03
             '
             form03.PelrelixExecDirectory = BIdata.BaseDirectory + BIdata.PelrelixDirectory
             form03.PelrelixExecName = BIdata.PelrelixName
@@ -587,7 +587,7 @@ Partial Public Class Form1
                 '
                 If form03.CheckOk Then
                     Debug.WriteLine("debug 実行画面が終了しました。")
-                    Dim form04 As New CreateCertRoot04
+                    Using form04 As New CreateCertRoot04
                     form04.SerialNumber = form03.SerialNumber
                     form04.PelrelixCertDirectoryBase = form03.PelrelixCertDirectoryBase
                     form04.Location = New Point(Location.X + 200, Location.Y + 100)
@@ -606,6 +606,7 @@ Partial Public Class Form1
                     証明書の失効RToolStripMenuItem.Enabled = True
                     失効リストの作成LToolStripMenuItem.Enabled = True
                     Debug.WriteLine("debug すべてのメニューを有効にしました。")
+                    End Using
                 Else
                     Debug.WriteLine("debug 実行画面で〔キャンセル〕が押されました。")
                     ' A cancelled issue also advances and saves the root serial, the same as a
@@ -619,16 +620,19 @@ Partial Public Class Form1
                 MessageStr += "処理を中止します。"
                 MessageBox.Show(MessageStr, "システムエラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End If
+            End Using
 
         End If
+        End Using
+        End Using
         '
     End Sub
 
     '
     Private Sub 証明書の失効RToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles 証明書の失効RToolStripMenuItem.Click
 
-        Dim form01 As New RevocateCert01
-        Dim form02 As New RevocateCert02
+        Using form01 As New RevocateCert01
+        Using form02 As New RevocateCert02
         '
         form01.RGdata = RGdata
         Do
@@ -664,7 +668,7 @@ Partial Public Class Form1
         If form02.CheckOk Then
             Debug.WriteLine("debug 入力確認画面で〔OK〕が押されました。")
 
-            Dim form03 As New RevocateCert03
+            Using form03 As New RevocateCert03
             '
             form03.PelrelixExecDirectory = BIdata.BaseDirectory + BIdata.PelrelixDirectory
             form03.PelrelixExecName = BIdata.PelrelixName
@@ -684,9 +688,10 @@ Partial Public Class Form1
             '
             If form03.CheckOk Then
                 Debug.WriteLine("debug 実行画面が終了しました。")
-                Dim form04 As New RevocateCert04
+                Using form04 As New RevocateCert04
                 form04.Location = New Point(Location.X + 200, Location.Y + 100)
                 form04.ShowDialog()
+                End Using
             Else
                 Debug.WriteLine("debug 実行画面で〔キャンセル〕が押されたか、失効に失敗しました。")
             End If
@@ -695,13 +700,16 @@ Partial Public Class Form1
             ' either case to give them the revoked icons.
             TreeViewDisplay()
             CertTableDisplay(CLng(form03.SerialNumber.Item(0)))
+            End Using
         End If
+        End Using
+        End Using
         '
     End Sub
     '
     Private Sub 失効リストの作成LToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles 失効リストの作成LToolStripMenuItem.Click
 
-        Dim form01 As New CreateX509crl01
+        Using form01 As New CreateX509crl01
         '
         form01.BIdata = BIdata
         form01.RGdata = RGdata
@@ -711,7 +719,7 @@ Partial Public Class Form1
         If form01.CheckOk Then
             Debug.WriteLine("debug 入力画面で〔確認〕が押されました。")
 
-            Dim form03 As New CreateX509crl03
+            Using form03 As New CreateX509crl03
             Dim Index As Integer = form01.ComboBoxAuthority.SelectedIndex
             '
             form03.PelrelixExecDirectory = BIdata.BaseDirectory + BIdata.PelrelixDirectory
@@ -749,7 +757,7 @@ Partial Public Class Form1
                 '
                 If form03.CheckOk Then
                     Debug.WriteLine("debug 実行画面が終了しました。")
-                    Dim form04 As New CreateX509crl04
+                    Using form04 As New CreateX509crl04
                     form04.CrlFilename = form03.CrlFilename
                     form04.Location = New Point(Location.X + 200, Location.Y + 100)
                     form04.ShowDialog()
@@ -761,6 +769,7 @@ Partial Public Class Form1
                     '失効リストを表示
                     TreeViewAddCrl(form03.SerialNumber, form03.Issuer)
                     RevoTableDisplay(form03.SerialNumber)
+                    End Using
                 Else
                     Debug.WriteLine("debug 実行画面で〔キャンセル〕が押されました。")
                     BIdata.NextSerialNumberCrl()
@@ -772,9 +781,11 @@ Partial Public Class Form1
                 MessageStr += "処理を中止します。"
                 MessageBox.Show(MessageStr, "システムエラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End If
+            End Using
         Else
             Debug.WriteLine("debug 入力画面で〔キャンセル〕が押されました。")
         End If
+        End Using
         '
     End Sub
     '
@@ -782,10 +793,11 @@ Partial Public Class Form1
 
         Debug.WriteLine("debug ログを表示します。")
         '
-        Dim form As New DispLog
+        Using form As New DispLog
         form.LogFilename = LOGdata.LogDirectory + LOGdata.LogName
         form.Location = Location
         form.ShowDialog()
+        End Using
 
     End Sub
     '
@@ -811,9 +823,10 @@ Partial Public Class Form1
 
         Debug.WriteLine("debug 連絡先を表示します。")
         '
-        Dim form As New DispContact
+        Using form As New DispContact
         form.Location = New Point(Location.X + 200, Location.Y + 100)
         form.ShowDialog()
+        End Using
 
     End Sub
 

@@ -62,7 +62,7 @@ Public Class ImportCertMiddle01
 
     '証明書ファイルを選択する
     Private Sub ButtonFile_Click(sender As System.Object, e As System.EventArgs) Handles ButtonFile.Click
-        Dim ofd As New OpenFileDialog()
+        Using ofd As New OpenFileDialog()
         ofd.Filter = "Certificate files (*.p12;*.pfx;*.cer)|*.p12;*.pfx;*.cer|" & _
             "All files (*.*)|*.*"
         ofd.FilterIndex = 1
@@ -85,6 +85,7 @@ Public Class ImportCertMiddle01
                 TextBoxPassword.Focus()
             End If
         End If
+        End Using
     End Sub
 
     '証明書ファイルを読み込む

@@ -64,7 +64,7 @@ Public Class SelectPicture
     ''' <param name="e">イベント</param>
     Private Sub ButtonCSR_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonCSR.Click
 
-        Dim OFD As New OpenFileDialog()
+        Using OFD As New OpenFileDialog()
 
         OFD.Filter = "Picture files|*.jpg; *.jpeg; *.gif; *.png; *.tif; *.tiff; *.bmp|All files (*.*)|*.*"
         OFD.FilterIndex = 1
@@ -96,6 +96,7 @@ Public Class SelectPicture
                 Debug.WriteLine("debug 画像の読み込みに失敗しました。")
             End Try
         End If
+        End Using
     End Sub
 
     ''' <summary>
