@@ -227,9 +227,38 @@ Public Class MiddleUserTests
         Dim bytes As Byte() = File.ReadAllBytes(picture)
         Dim raw As String = BitConverter.ToString(original.RawData)
         Assert.Contains(BitConverter.ToString(bytes), raw)
+        ' The original file name is the name alone, without the folder's separator.
+        Assert.Contains("0C-08-" + BitConverter.ToString(System.Text.Encoding.UTF8.GetBytes("face.png")), raw)
         Assert.True(Verifies(cert, Path.Combine(dir, "1.cer")))
         Assert.Equal("US", rg.GetCertType(2001))
         Assert.Equal("taro@example.jp", rg.GetString(2001, "EM"))
+    End Sub
+
+    ''' <summary>
+    ''' Subject text holding "&" or "<" reaches the engine escaped, so the request stays well
+    ''' formed and the certificate carries the text as typed.
+    ''' </summary>
+    <Fact>
+    Public Sub SubjectTextWithAmpersandAndLessThanIsIssued()
+        SetupRoot()
+        Dim issue As New torderex.pelrelixCertIssue
+        issue.PelrelixExecDirectory = bin
+        issue.SerialNumber = 2002
+        issue.SignatureAlgorithm = "SHA-256"
+        issue.Issuer = 1
+        issue.NotBefore = Date.Today
+        issue.NotAfter = Date.Today.AddYears(1)
+        issue.Country = "JP"
+        issue.Organization = "R&D <Lab>"
+        issue.CommonName = "Taro & Hanako"
+        issue.ProviderName = "Microsoft Enhanced RSA and AES Cryptographic Provider"
+        issue.Keysize = 1024
+        issue.CertFilename = Path.Combine(dir, "2002")
+        issue.CertExtend = "cer"
+        Assert.Equal(0, issue.sendCommand())
+        Dim cert As New X509Certificate2(Path.Combine(dir, "2002.cer"))
+        Assert.Contains("R&D <Lab>", cert.Subject)
+        Assert.Contains("Taro & Hanako", cert.Subject)
     End Sub
 
     ''' <summary>

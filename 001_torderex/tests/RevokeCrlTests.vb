@@ -104,6 +104,25 @@ Public Class RevokeCrlTests
         form01.Close()
     End Sub
 
+    ''' <summary>
+    ''' The yearly cycles give the first October 1 (Year10) or April 1 (Year4) after this update.
+    ''' </summary>
+    <Fact>
+    Public Sub CrlNextUpdateOfTheYearlyCyclesIsTheFirstBoundaryAfterThisUpdate()
+        Dim form01 As New torderex.CreateX509crl01
+        form01.BIdata = New torderex.BaseInfoData
+        form01.RGdata = New torderex.RegistData(dir + "/", "Registry")
+        form01.Show()
+        Dim thisUpdate As New Date(Date.Today.Year + 1, 2, 1)
+        form01.BIdata.CrlCycle = "Year10"
+        form01.DateTimePickerThisUpdate.Value = thisUpdate
+        Assert.Equal(New Date(thisUpdate.Year, 10, 1), Date.Parse(form01.TextBoxNextUpdate.Text))
+        form01.BIdata.CrlCycle = "Year4"
+        form01.DateTimePickerThisUpdate.Value = thisUpdate.AddDays(1)
+        Assert.Equal(New Date(thisUpdate.Year, 4, 1), Date.Parse(form01.TextBoxNextUpdate.Text))
+        form01.Close()
+    End Sub
+
     <Fact>
     Public Sub LogDisplayShowsTheLinesWritten()
         Dim log As New torderex.LogFile

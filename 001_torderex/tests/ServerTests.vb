@@ -132,6 +132,13 @@ Public Class ServerTests
         analyze.ReadAndAnalyze(pem)
         Assert.NotEqual(0, analyze.ReturnCode)
         Assert.NotEqual("", analyze.ErrorMessage)
+
+        Dim empty As String = Path.Combine(dir, "empty.csr")
+        File.WriteAllText(empty, "")
+        analyze = New torderex.CsrAnalyze
+        analyze.ReadAndAnalyze(empty)
+        Assert.Equal(-3, analyze.ReturnCode)
+        Assert.Equal("CSRファイルの読み込みに失敗しました。", analyze.ErrorMessage)
     End Sub
 
 End Class
