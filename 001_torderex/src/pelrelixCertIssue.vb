@@ -1,4 +1,5 @@
 Imports System.IO
+Imports System.Security
 
 ''' <summary>
 ''' Holds the settings for one certificate and passes them to the command-line issuing tool as
@@ -181,42 +182,42 @@ Public Class pelrelixCertIssue
         ' when Nothing; the other subject fields are left out when null or empty.
         XmlData.Add("      <countryName>" + Country + "</countryName>")
         If String.IsNullOrEmpty(StateOrProvince) = False Then
-            XmlData.Add("      <stateOrProvinceName>" + System.Security.SecurityElement.Escape(StateOrProvince) + "</stateOrProvinceName>")
+            XmlData.Add("      <stateOrProvinceName>" + SecurityElement.Escape(StateOrProvince) + "</stateOrProvinceName>")
         End If
         If String.IsNullOrEmpty(Locality) = False Then
-            XmlData.Add("      <localityName>" + System.Security.SecurityElement.Escape(Locality) + "</localityName>")
+            XmlData.Add("      <localityName>" + SecurityElement.Escape(Locality) + "</localityName>")
         End If
-        XmlData.Add("      <organizationName>" + System.Security.SecurityElement.Escape(Organization) + "</organizationName>")
+        XmlData.Add("      <organizationName>" + SecurityElement.Escape(Organization) + "</organizationName>")
         If String.IsNullOrEmpty(OrganizationUnit1) = False Then
-            XmlData.Add("      <organizationUnitName>" + System.Security.SecurityElement.Escape(OrganizationUnit1) + "</organizationUnitName>")
+            XmlData.Add("      <organizationUnitName>" + SecurityElement.Escape(OrganizationUnit1) + "</organizationUnitName>")
         End If
         If String.IsNullOrEmpty(OrganizationUnit2) = False Then
-            XmlData.Add("      <organizationUnitName>" + System.Security.SecurityElement.Escape(OrganizationUnit2) + "</organizationUnitName>")
+            XmlData.Add("      <organizationUnitName>" + SecurityElement.Escape(OrganizationUnit2) + "</organizationUnitName>")
         End If
         If String.IsNullOrEmpty(OrganizationUnit3) = False Then
-            XmlData.Add("      <organizationUnitName>" + System.Security.SecurityElement.Escape(OrganizationUnit3) + "</organizationUnitName>")
+            XmlData.Add("      <organizationUnitName>" + SecurityElement.Escape(OrganizationUnit3) + "</organizationUnitName>")
         End If
         If String.IsNullOrEmpty(Email) = False Then
-            XmlData.Add("      <eMail>" + System.Security.SecurityElement.Escape(Email) + "</eMail>")
+            XmlData.Add("      <eMail>" + SecurityElement.Escape(Email) + "</eMail>")
         End If
         If String.IsNullOrEmpty(Postal) = False Then
-            XmlData.Add("      <postalCode>" + System.Security.SecurityElement.Escape(Postal) + "</postalCode>")
+            XmlData.Add("      <postalCode>" + SecurityElement.Escape(Postal) + "</postalCode>")
         End If
         If String.IsNullOrEmpty(Street) = False Then
-            XmlData.Add("      <streetAddress>" + System.Security.SecurityElement.Escape(Street) + "</streetAddress>")
+            XmlData.Add("      <streetAddress>" + SecurityElement.Escape(Street) + "</streetAddress>")
         End If
-        XmlData.Add("      <commonName>" + System.Security.SecurityElement.Escape(CommonName) + "</commonName>")
+        XmlData.Add("      <commonName>" + SecurityElement.Escape(CommonName) + "</commonName>")
         If String.IsNullOrEmpty(JIcountry) = False Then
-            XmlData.Add("      <jurisdictionOfIncorporationCountryName>" + System.Security.SecurityElement.Escape(JIcountry) + "</jurisdictionOfIncorporationCountryName>")
+            XmlData.Add("      <jurisdictionOfIncorporationCountryName>" + SecurityElement.Escape(JIcountry) + "</jurisdictionOfIncorporationCountryName>")
         End If
         If String.IsNullOrEmpty(JIstateOrProvince) = False Then
-            XmlData.Add("      <jurisdictionOfIncorporationStateOrProvinceName>" + System.Security.SecurityElement.Escape(JIstateOrProvince) + "</jurisdictionOfIncorporationStateOrProvinceName>")
+            XmlData.Add("      <jurisdictionOfIncorporationStateOrProvinceName>" + SecurityElement.Escape(JIstateOrProvince) + "</jurisdictionOfIncorporationStateOrProvinceName>")
         End If
         If String.IsNullOrEmpty(JIlocality) = False Then
-            XmlData.Add("      <jurisdictionOfIncorporationLocalityName>" + System.Security.SecurityElement.Escape(JIlocality) + "</jurisdictionOfIncorporationLocalityName>")
+            XmlData.Add("      <jurisdictionOfIncorporationLocalityName>" + SecurityElement.Escape(JIlocality) + "</jurisdictionOfIncorporationLocalityName>")
         End If
         If String.IsNullOrEmpty(JInumber) = False Then
-            XmlData.Add("      <jurisdictionOfIncorporationNumber>" + System.Security.SecurityElement.Escape(JInumber) + "</jurisdictionOfIncorporationNumber>")
+            XmlData.Add("      <jurisdictionOfIncorporationNumber>" + SecurityElement.Escape(JInumber) + "</jurisdictionOfIncorporationNumber>")
         End If
         XmlData.Add("    </subject>")
         XmlData.Add("    <subjectPublickeyInfo />")
@@ -258,21 +259,21 @@ Public Class pelrelixCertIssue
             XmlData.Add("          <policyOID>" + PolicyOID + "</policyOID>")
 
             If Left(PolicyURI, 4) = "http" Then
-                XmlData.Add("          <CPSuri>" + System.Security.SecurityElement.Escape(PolicyURI) + "</CPSuri>")
+                XmlData.Add("          <CPSuri>" + SecurityElement.Escape(PolicyURI) + "</CPSuri>")
             Else
-                XmlData.Add("          <userNotice>" + System.Security.SecurityElement.Escape(PolicyURI) + "</userNotice>")
+                XmlData.Add("          <userNotice>" + SecurityElement.Escape(PolicyURI) + "</userNotice>")
             End If
             XmlData.Add("        </policyInfo>")
             XmlData.Add("      </certificatePolicies>")
         End If
         If String.IsNullOrEmpty(CrlDistribution) = False Then
             XmlData.Add("      <cRLDistributionPoints>")
-            XmlData.Add("        <distUrl>" + System.Security.SecurityElement.Escape(CrlDistribution) + "</distUrl>")
+            XmlData.Add("        <distUrl>" + SecurityElement.Escape(CrlDistribution) + "</distUrl>")
             XmlData.Add("      </cRLDistributionPoints>")
         End If
         If String.IsNullOrEmpty(AuthInfo) = False Then
             XmlData.Add("      <AuthorityInfoAccess>")
-            XmlData.Add("        <caIssuer>" + System.Security.SecurityElement.Escape(AuthInfo) + "</caIssuer>")
+            XmlData.Add("        <caIssuer>" + SecurityElement.Escape(AuthInfo) + "</caIssuer>")
             XmlData.Add("      </AuthorityInfoAccess>")
         End If
         If String.IsNullOrEmpty(ImageFilename) = False Then
@@ -311,7 +312,7 @@ Public Class pelrelixCertIssue
             XmlData.Add("            <sequence>")
             XmlData.Add("              <sequence>")
             XmlData.Add("                <oid>0.2.440.200280.100.100</oid>")
-            XmlData.Add("                <utf8String>" + System.Security.SecurityElement.Escape(Filename) + "</utf8String>")
+            XmlData.Add("                <utf8String>" + SecurityElement.Escape(Filename) + "</utf8String>")
             XmlData.Add("              </sequence>")
             XmlData.Add("              <sequence>")
             XmlData.Add("                <oid>0.2.440.200280.100.101</oid>")
@@ -322,7 +323,7 @@ Public Class pelrelixCertIssue
             XmlData.Add("                <bitString format=""file"">")
             ' The bit string takes the full original path, not the trimmed Filename, so the
             ' tool must be able to read that path.
-            XmlData.Add("                  0," + System.Security.SecurityElement.Escape(ImageFilename))
+            XmlData.Add("                  0," + SecurityElement.Escape(ImageFilename))
             XmlData.Add("                </bitString>")
             XmlData.Add("              </sequence>")
             XmlData.Add("            </sequence>")
@@ -383,7 +384,7 @@ Public Class pelrelixCertIssue
 
         Else
             XmlData.Add("  <csr format=""file"">")
-            XmlData.Add("    " + System.Security.SecurityElement.Escape(CsrFilename))
+            XmlData.Add("    " + SecurityElement.Escape(CsrFilename))
             XmlData.Add("  </csr>")
         End If
         ' Only 1 and 7 select an output option; every other value gives a plain output
@@ -397,11 +398,11 @@ Public Class pelrelixCertIssue
         End If
 
         ' The extension and file name are always written, as empty text when Nothing.
-        XmlData.Add("    <filename extend=""" + CertExtend + """>" + System.Security.SecurityElement.Escape(CertFilename) + "</filename>")
+        XmlData.Add("    <filename extend=""" + CertExtend + """>" + SecurityElement.Escape(CertFilename) + "</filename>")
 
         ' The password element is omitted when the password is null or empty.
         If String.IsNullOrEmpty(CertPassword) = False Then
-            XmlData.Add("    <password>" + System.Security.SecurityElement.Escape(CertPassword) + "</password>")
+            XmlData.Add("    <password>" + SecurityElement.Escape(CertPassword) + "</password>")
         End If
         XmlData.Add("  </output>")
         XmlData.Add("</beginCertificate>")
