@@ -289,9 +289,6 @@ Public Class pelrelixCertIssue
             ' The backslash is searched only when no forward slash is present.
             If idx < 0 Then
                 idx = ImageFilename.LastIndexOf("\")
-                If idx < 0 Then
-                    idx = -1
-                End If
             End If
             ' idx is -1 when the path has no separator, so the whole string is taken as the
             ' file name.
