@@ -78,9 +78,6 @@ Public Class pelrelixCertImport
                     If (exitCode = 0) Then
                         Debug.WriteLine("証明書を発行しました。")
                         result = 0
-                        ' The request file is removed here on success, and in Finally after failure or
-                        ' timeout.
-                        File.Delete(pelrelix)
                     Else
                         'pia コマンドの異常終了
                         Debug.WriteLine("証明書の発行に失敗しました。")
@@ -101,6 +98,7 @@ Public Class pelrelixCertImport
                 result = 1  '異常終了
             Finally
                 If p IsNot Nothing Then p.Dispose()
+                ' The request file holds the password, so it is removed whatever the outcome.
                 Try
                     File.Delete(pelrelix)
                 Catch ex As Exception
