@@ -45,11 +45,12 @@ internal class beginX509crlALL : IDisposable
 				issuerNumber = authorityList[index];
 				string keyUsage = fds.getString(issuerNumber, "ku");
 				string keyUsageCritical = fds.getString(issuerNumber, "k-");
-				// Stops the loop when key usage is marked critical and lacks cRLSign. A key usage
+				// Skips the authority when key usage is marked critical and lacks cRLSign. A key usage
 				// that is absent or not critical lets the authority through.
 				if ((string.IsNullOrEmpty(keyUsage) || keyUsage.IndexOf("cRLSign") < 0) && (!string.IsNullOrEmpty(keyUsageCritical) && keyUsageCritical == "critical"))
 				{
-					break;
+					index = index + 1;
+					continue;
 				}
 				DateTime notBefore = Convert.ToDateTime(fds.getString(issuerNumber, "nb"));
 				DateTime notAfter = Convert.ToDateTime(fds.getString(issuerNumber, "na"));
@@ -62,11 +63,12 @@ internal class beginX509crlALL : IDisposable
 					notAfter = notAfter.AddHours(-9);
 				}
 				DateTime now = DateTime.Now;
-				// Both bounds are inclusive. An authority outside its validity period also ends
-				// the loop.
+				// Both bounds are inclusive. An authority outside its validity period is also
+				// skipped.
 				if (!(notBefore <= now) || !(DateTime.Now <= notAfter))
 				{
-					break;
+					index = index + 1;
+					continue;
 				}
 				Module1.infoMessage(string.Concat("シリアル番号が ", issuerNumber.ToString(), " の認証局の失効リストを作成します。"));
 				asn1 issuerName = new asn1();

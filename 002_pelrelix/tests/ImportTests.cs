@@ -58,12 +58,12 @@ public class ImportTests : IDisposable
 
     /// <summary>
     /// A CA certificate and key made by openssl, packed into name.p12 (password 1234), with
-    /// name.cer (DER) beside it, signed with the digest.
+    /// name.cer (DER) beside it, signed with the digest, with the key usage given.
     /// </summary>
-    void OpensslCa(string name, int serial, string digest = "sha256")
+    void OpensslCa(string name, int serial, string digest = "sha256", string keyUsage = "keyCertSign,cRLSign")
     {
         Assert.Equal(0, Openssl("req -x509 -newkey rsa:2048 -nodes -" + digest + " -days 3650 -subj /C=JP/O=Test/CN=" + name +
-            " -set_serial " + serial + " -addext basicConstraints=critical,CA:TRUE -addext keyUsage=keyCertSign,cRLSign" +
+            " -set_serial " + serial + " -addext basicConstraints=critical,CA:TRUE -addext keyUsage=" + keyUsage +
             " -keyout " + name + ".pem -out " + name + ".crt"));
         Assert.Equal(0, Openssl("pkcs12 -export -in " + name + ".crt -inkey " + name + ".pem -out " + name + ".p12 -passout pass:1234" + Pbe));
         Assert.Equal(0, Openssl("x509 -in " + name + ".crt -outform DER -out " + name + ".cer"));
@@ -81,14 +81,14 @@ public class ImportTests : IDisposable
 
     /// <summary>
     /// Issues a certificate (a root when issuer is 0) with a new key, written as file.cer and
-    /// file.key, starting now (GMT); as file.p12 (password 1234) with the certificate of withCert
-    /// when that is not 0.
+    /// file.key, starting now or at notBefore (GMT); as file.p12 (password 1234) with the
+    /// certificate of withCert when that is not 0.
     /// </summary>
-    int Issue(string exe, long serial, long issuer, string file, long withCert = 0)
+    int Issue(string exe, long serial, long issuer, string file, long withCert = 0, DateTime? notBefore = null)
     {
         return Run(exe, "<beginCertificate action=\"issue\"><certificate><version>v3</version><serialNumber>" + serial + "</serialNumber>" +
             "<signatureAlgorithm>SHA-256</signatureAlgorithm><issuer>" + (issuer == 0 ? "mySelf" : issuer.ToString()) + "</issuer>" +
-            "<validity timezone=\"GMT\"><notBefore>" + DateTime.UtcNow.AddDays(issuer == 0 ? -1 : 0).ToString("yyyy/MM/dd HH:mm:ss") + "</notBefore>" +
+            "<validity timezone=\"GMT\"><notBefore>" + (notBefore ?? DateTime.UtcNow.AddDays(issuer == 0 ? -1 : 0)).ToString("yyyy/MM/dd HH:mm:ss") + "</notBefore>" +
             "<notAfter>" + DateTime.UtcNow.AddYears(issuer == 0 ? 10 : 1).ToString("yyyy/MM/dd HH:mm:ss") + "</notAfter></validity>" +
             "<subject><countryName>JP</countryName><organizationName>Test</organizationName><commonName>" + file + "</commonName></subject>" +
             "<subjectPublickeyInfo /><extensions><subjectKeyIdentifier><subjectKeyHash method=\"SHA-1\" /></subjectKeyIdentifier>" +
@@ -147,5 +147,21 @@ public class ImportTests : IDisposable
 
         Assert.Equal(0, Run(exe, "<beginX509crl action=\"issueAll\"></beginX509crl>"));
         Assert.Equal(0, Openssl("crl -inform DER -in CA_5_compromise.crl -CAfile ca.crt -noout"));
+    }
+
+    [Fact]
+    public void AuthoritiesThatCannotSignAListAreSkippedAndTheLaterOnesGetTheirs()
+    {
+        OpensslCa("ca", 5, keyUsage: "critical,keyCertSign");
+        string exe = Engine("store");
+        Assert.Equal(0, Run(exe, Import(Path.Combine(dir, "ca"), "p12", "1234")));
+        Assert.Equal(0, Issue(exe, 10, 0, "next", notBefore: DateTime.UtcNow.AddDays(1)));
+        Assert.Equal(0, Issue(exe, 20, 0, "root"));
+
+        Assert.Equal(0, Run(exe, "<beginX509crl action=\"issueAll\"></beginX509crl>"));
+        Assert.False(File.Exists(Path.Combine(dir, "CA_5_compromise.crl")));
+        Assert.False(File.Exists(Path.Combine(dir, "CA_10_compromise.crl")));
+        Assert.Equal(0, Openssl("x509 -inform DER -in root.cer -out root.crt"));
+        Assert.Equal(0, Openssl("crl -inform DER -in CA_20_compromise.crl -CAfile root.crt -noout"));
     }
 }
