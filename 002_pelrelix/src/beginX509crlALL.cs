@@ -317,7 +317,10 @@ internal class beginX509crlALL : IDisposable
 		// UTC time that setUTCTime writes.
 		thisUpdate.setUTCTime(DateTime.Now.AddHours(-9));
 		nextUpdate.setUTCTime(Convert.ToDateTime("2049/12/31 00:00:00").AddHours(-9));
-		this.makeSubject(revokedCertificates);
+		if (!this.makeSubject(revokedCertificates))
+		{
+			return false;
+		}
 		byte[] subjectKeyIdentifier = fds.getArray(issuerNumber, "sk");
 		if (subjectKeyIdentifier != null && subjectKeyIdentifier.Length > 0)
 		{
@@ -531,8 +534,8 @@ internal class beginX509crlALL : IDisposable
 				count = 0;
 				for (long i = 0; i < serialNumberList.Length; i++)
 				{
-					// An exception for one certificate, such as an unparsable "na" date, drops
-					// only that certificate, and the loop goes on with the next serial.
+					// An exception for one certificate, such as an unparsable "na" date, ends the
+					// list with an error, so that no certificate is left out of it.
 					try
 					{
 						// Only certificates whose "is" equals this authority's number are listed,
@@ -601,8 +604,13 @@ internal class beginX509crlALL : IDisposable
 							}
 						}
 					}
-					catch (Exception)
+					catch (Exception exception)
 					{
+						Module1.errorMessage(20115, "失効リストに載せる証明書の読み込みに失敗しました。");
+						Module1.errorMessage2(serialNumberList[(int)i].ToString() + "は無効です。");
+						Module1.errorMessage2(exception.Message);
+						flag = false;
+						return flag;
 					}
 				}
 				if (count != 0)

@@ -906,7 +906,7 @@ class beginX509crlPh2 : IDisposable
                             }
 
                             // Convert.ToDateTime throws on text it cannot read. The catch below
-                            // then skips this serial.
+                            // then ends the list with an error.
                             System.DateTime wdtgm = System.Convert.ToDateTime(wrs);
 
                             wrs = fds.getString(snlist[i], "rz");
@@ -1020,7 +1020,13 @@ class beginX509crlPh2 : IDisposable
                             mry2.Dispose();
                             mry1.Dispose();
                         }
-                        catch (Exception) { }
+                        catch (Exception x)
+                        {
+                            Module1.errorMessage(70103, "失効した証明書の読み込みに失敗しました。");
+                            Module1.errorMessage2(snlist[nl] + "は無効です。");
+                            Module1.errorMessage2(x.Message);
+                            return false;
+                        }
 
                         zteel:
 
