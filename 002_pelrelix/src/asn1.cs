@@ -1026,13 +1026,13 @@ internal partial class asn1 : IDisposable
     }
 
     /// <summary>
-    /// Same layout as setSequence, with tag 0x80, the context-specific primitive tag [0], wrapping
-    /// the child encodings.
+    /// Same layout as setSequence, with tag 0xA0, the context-specific constructed tag [0],
+    /// wrapping the child encodings.
     /// </summary>
     [return: MarshalAs(UnmanagedType.U1)]
     public bool setChoice(asn1 VL1, asn1 VL2, asn1 VL3, asn1 VL4, asn1 VL5, asn1 VL6, asn1 VL7, asn1 VL8, asn1 VL9)
     {
-        this.tag = 0x80;
+        this.tag = 0xA0;
         this.length = ((((((((VL1.buffSize + VL2.buffSize) + VL3.buffSize) + VL4.buffSize) + VL5.buffSize) + VL6.buffSize) + VL7.buffSize) + VL8.buffSize) + VL9.buffSize);
         this.value = new byte[(int)this.length];
         int size1 = VL1.buffSize;
@@ -1068,7 +1068,7 @@ internal partial class asn1 : IDisposable
     [return: MarshalAs(UnmanagedType.U1)]
     public bool setChoice(asn1 VL1, asn1 VL2, asn1 VL3, asn1 VL4, asn1 VL5, asn1 VL6, asn1 VL7, asn1 VL8)
     {
-        this.tag = 0x80;
+        this.tag = 0xA0;
         this.length = (((((((VL1.buffSize + VL2.buffSize) + VL3.buffSize) + VL4.buffSize) + VL5.buffSize) + VL6.buffSize) + VL7.buffSize) + VL8.buffSize);
         this.value = new byte[(int)this.length];
         int size1 = VL1.buffSize;
@@ -1101,7 +1101,7 @@ internal partial class asn1 : IDisposable
     [return: MarshalAs(UnmanagedType.U1)]
     public bool setChoice(asn1 VL1, asn1 VL2, asn1 VL3, asn1 VL4, asn1 VL5, asn1 VL6, asn1 VL7)
     {
-        this.tag = 0x80;
+        this.tag = 0xA0;
         this.length = ((((((VL1.buffSize + VL2.buffSize) + VL3.buffSize) + VL4.buffSize) + VL5.buffSize) + VL6.buffSize) + VL7.buffSize);
         this.value = new byte[(int)this.length];
         int size1 = VL1.buffSize;
@@ -1131,7 +1131,7 @@ internal partial class asn1 : IDisposable
     [return: MarshalAs(UnmanagedType.U1)]
     public bool setChoice(asn1 VL1, asn1 VL2, asn1 VL3, asn1 VL4, asn1 VL5, asn1 VL6)
     {
-        this.tag = 0x80;
+        this.tag = 0xA0;
         this.length = (((((VL1.buffSize + VL2.buffSize) + VL3.buffSize) + VL4.buffSize) + VL5.buffSize) + VL6.buffSize);
         this.value = new byte[(int)this.length];
         int size1 = VL1.buffSize;
@@ -1158,7 +1158,7 @@ internal partial class asn1 : IDisposable
     [return: MarshalAs(UnmanagedType.U1)]
     public bool setChoice(asn1 VL1, asn1 VL2, asn1 VL3, asn1 VL4, asn1 VL5)
     {
-        this.tag = 0x80;
+        this.tag = 0xA0;
         this.length = ((((VL1.buffSize + VL2.buffSize) + VL3.buffSize) + VL4.buffSize) + VL5.buffSize);
         this.value = new byte[(int)this.length];
         int size1 = VL1.buffSize;
@@ -1182,7 +1182,7 @@ internal partial class asn1 : IDisposable
     [return: MarshalAs(UnmanagedType.U1)]
     public bool setChoice(asn1 VL1, asn1 VL2, asn1 VL3, asn1 VL4)
     {
-        this.tag = 0x80;
+        this.tag = 0xA0;
         this.length = (((VL1.buffSize + VL2.buffSize) + VL3.buffSize) + VL4.buffSize);
         this.value = new byte[(int)this.length];
         int size1 = VL1.buffSize;
@@ -1203,7 +1203,7 @@ internal partial class asn1 : IDisposable
     [return: MarshalAs(UnmanagedType.U1)]
     public bool setChoice(asn1 VL1, asn1 VL2, asn1 VL3)
     {
-        this.tag = 0x80;
+        this.tag = 0xA0;
         this.length = ((VL1.buffSize + VL2.buffSize) + VL3.buffSize);
         this.value = new byte[(int)this.length];
         int size1 = VL1.buffSize;
@@ -1221,7 +1221,7 @@ internal partial class asn1 : IDisposable
     [return: MarshalAs(UnmanagedType.U1)]
     public bool setChoice(asn1 VL1, asn1 VL2)
     {
-        this.tag = 0x80;
+        this.tag = 0xA0;
         this.length = VL1.buffSize + VL2.buffSize;
         this.value = new byte[(int)this.length];
         int size1 = VL1.buffSize;
@@ -1235,7 +1235,7 @@ internal partial class asn1 : IDisposable
     [return: MarshalAs(UnmanagedType.U1)]
     public bool setChoice(asn1 VL1)
     {
-        this.tag = 0x80;
+        this.tag = 0xA0;
         this.length = VL1.buffSize;
         this.value = new byte[(int)this.length];
         int size1 = VL1.buffSize;
